@@ -1,13 +1,13 @@
 Option Explicit On
 
 Imports Agilent.RALVITRA.Ag86038x.UserInterface
-Imports Agilent.RALVITRA.Solnono.InstrumentObjects
+Imports Agilent.RALVITRA.Ag86038x.InstrumentObjects
 Imports System.Math
-Imports Agilent.RALVITRA.Solnono.InstrumentServer
+Imports Agilent.RALVITRA.Ag86038x.InstrumentServer
 Imports System.Reflection.Assembly
 Imports System.IO.File
 
-Namespace Global.Agilent.RALVITRA.Solnono.UserInterface
+Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
 
     Public Class DisplayUI
 
@@ -100,7 +100,7 @@ Namespace Global.Agilent.RALVITRA.Solnono.UserInterface
         End Sub
 
 #End Region
-        Public LastMeasResults As Agilent.RALVITRA.Solnono.InstrumentObjects.ODAMeasResults
+        Public LastMeasResults As Agilent.RALVITRA.Ag86038x.InstrumentObjects.ODAMeasResults
 
 #Region "DisplayUI Private Variables"
         Private m_DGDMeanValue1 As Double

@@ -1,7 +1,7 @@
 Imports Agilent.RALVITRA.Ag86038x.UserInterface
-Namespace Global.Agilent.RALVITRA.Solnono.UserInterface
+Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
 Partial Class ucMarkerSearch
-    Inherits Agilent.RALVITRA.Solnono.UserInterface.ODAPanel
+    Inherits Agilent.RALVITRA.Ag86038x.UserInterface.ODAPanel
 
     'UserControl overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -1,8 +1,8 @@
 Imports Agilent.RALVITRA.Ag86038x.UserInterface
-Imports Agilent.RALVITRA.Solnono.InstrumentObjects.ODACommon
-Imports Agilent.RALVITRA.Solnono.InstrumentObjects
+Imports Agilent.RALVITRA.Ag86038x.InstrumentObjects.ODACommon
+Imports Agilent.RALVITRA.Ag86038x.InstrumentObjects
 
-Namespace Global.Agilent.RALVITRA.Solnono.UserInterface
+Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
 Public Class ucMarkerSearch
     Inherits ODAPanel
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports Agilent.RALVITRA.Ag86038x.UserInterface
-Imports Agilent.RALVITRA.Solnono.InstrumentObjects
+Imports Agilent.RALVITRA.Ag86038x.InstrumentObjects
 
-Namespace Global.Agilent.RALVITRA.Solnono.UserInterface
+Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
 Public Class ucPorts
     Inherits ODAPanel
 

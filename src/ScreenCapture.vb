@@ -49,8 +49,8 @@ Public Class ScreenCapture
             ' them.
             Dim srcDeviceContext As IntPtr = g.GetHdc()
             Dim destDeviceContext As IntPtr = g2.GetHdc()
-            Dim resultCode As Long = BitBlt(destDeviceContext.ToInt32(), 0, 0, MainForm.ClientRectangle.Width, _
-                            MainForm.ClientRectangle.Height, srcDeviceContext.ToInt32, 0, 0, SRCCOPY)
+            Dim resultCode As Long = BitBlt(destDeviceContext, 0, 0, MainForm.ClientRectangle.Width, _
+                            MainForm.ClientRectangle.Height, srcDeviceContext, 0, 0, SRCCOPY)
             ' BitBlt returns zero on failure; the handles are released before leaving.
             If resultCode = 0 Then
                 MsgBox("An error occurred trying to BitBlt the image.")
@@ -112,9 +112,9 @@ Public Class ScreenCapture
     '*****************************************************************************************
     '*	API Declares
     '*****************************************************************************************
-    Private Declare Function BitBlt Lib "gdi32" (ByVal hDestDC As Integer, ByVal x As Integer, ByVal y As Integer, _
+    Private Declare Function BitBlt Lib "gdi32" (ByVal hDestDC As IntPtr, ByVal x As Integer, ByVal y As Integer, _
                                ByVal nWidth As Integer, ByVal nHeight As Integer, _
-                               ByVal hSrcDC As Integer, ByVal xSrc As Integer, _
+                               ByVal hSrcDC As IntPtr, ByVal xSrc As Integer, _
                                ByVal ySrc As Integer, ByVal dwRop As Integer) As Integer
 
     Declare Function GetLastError Lib "kernel32.dll" () As Long

@@ -10,19 +10,6 @@ Partial Public Class formMain
     Inherits System.Windows.Forms.Form
 
 #Region "  Initialize Control and Serial number "
-    Public m_MenuBackup As MainMenu         'Used to save the menu bar when entering full screen plot mode.
-    Public ScreenCaptureUtil As ScreenCapture
-    ''' <summary>
-    ''' The page counter for quad printing. It is reset to 0 at the start of each PrintAllDocuments
-    ''' job.
-    ''' </summary>
-    Public m_PrintGraphNum As Integer
-
-#If _SOFTWARE_VERSION_<78 Then
-    Dim fp As FPSERVICELib.FPcontrol ' Tsunami FPSERVICE instance
-#Else
-    Dim fp As FPSERVICELib.FPcontrol
-#End If
 
     Private Sub InitFrontPanel()
         ' Get control of the Tsunami front panel
@@ -45,23 +32,6 @@ Partial Public Class formMain
 #End Region
 
 #Region " vb.NET designed controls "
-
-    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
-    Friend WithEvents pnlRightSide As System.Windows.Forms.Panel
-    Friend WithEvents ImageTimer As System.Windows.Forms.Timer
-    Friend WithEvents ToolBar1 As System.Windows.Forms.ToolBar
-    Friend WithEvents PrintAllDocuments As System.Drawing.Printing.PrintDocument
-    Friend WithEvents UcODAGraph4 As ucODAGraph
-    Friend WithEvents UcODAGraph3 As ucODAGraph
-    Friend WithEvents UcODAGraph2 As ucODAGraph
-    Friend WithEvents MdiClient1 As System.Windows.Forms.MdiClient
-    Friend WithEvents UcODAGraph1 As ucODAGraph
-    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents pnlGraph As System.Windows.Forms.Panel
-    Friend WithEvents UcWizQuality1 As ucWizQuality
-    Friend WithEvents UcWizMeasType1 As ucWizMeasType
-    Friend WithEvents UcStatusRow1 As ucStatusRow
-    Friend WithEvents UcDUTConfig1 As ucWizDUTConfig
 
     Private Sub BuildControlMisc()
         Me.MdiClient1 = New System.Windows.Forms.MdiClient

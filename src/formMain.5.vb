@@ -458,7 +458,7 @@ Partial Public Class formMain
             End If
         Catch
             ' The exception if raised in cases where the graph is still being initialized
-            Logging.LogToFile("Can't resize graphs - not created yet.")
+            Logging.LogToFile("Can't resize graphs - not created yet.", Logging.LogFile.Graphics)
         End Try
     End Sub
 

@@ -14,7 +14,7 @@ Imports Agilent.RALVITRA.Ag86038x.Engine
 ''' StartUp Module for Optical Dispersion Analyzer
 ''' </summary>
 Friend Module modStartUp
-    Public Declare Function RegisterWindowMessageA Lib "user32" (ByVal name As String) As Integer
+    Public ReadOnly RegisterWindowMessageA As Func(Of String, Integer) = AddressOf Win32Api.User32.RegisterWindowMessageA
     ''' <summary>
     ''' RegisterWindowMessageA returns the same ID for the same name in every process, so
     ''' another program registering these names can post matching messages. It returns 0 if
@@ -299,6 +299,101 @@ Friend Module modStartUp
     Public Sub InstServer_NormalizationState(ByVal State As InstrumentServer.NormalizationValidator.eNormalzationState) Handles InstServer.NormalizationState
         Dim qInvokeArgs() As Object = {State}
         InvokeUIHandler(eEventName.NormalizationState, qInvokeArgs)
+    End Sub
+
+    ''' <summary>
+    ''' Passes a server event, which may come from a worker thread, to the display's
+    ''' UIManager.EventHandler_* on the UI thread (posted through MainForm.BeginInvoke, so the
+    ''' caller does not wait) and to RCServer.EventHandler_*, which notifies a remote client.
+    ''' The display's trigger and sweep handlers take the older forms (status; status and test
+    ''' type), so they get only the leading arguments; the remote client gets them all.
+    ''' Events raised before UIManager exists, or once the main window is gone, are dropped.
+    ''' </summary>
+    Public Sub InvokeUIHandler(ByVal EventName As eEventName, ByVal InvokeArgs() As Object)
+        Dim ui As DisplayUI = UIManager
+        If ui Is Nothing OrElse MainForm Is Nothing Then Exit Sub
+
+        Dim UIHandler As System.Delegate = Nothing
+        Dim UIArgs() As Object = InvokeArgs
+        Select Case EventName
+            Case eEventName.InitializationProgress
+                UIHandler = New delInvokableOperationProgress(AddressOf ui.EventHandler_InitializationProgress)
+            Case eEventName.TriggerProgress
+                UIHandler = New delInvokableOperationProgress(AddressOf ui.EventHandler_TriggerProgress)
+                UIArgs = New Object() {InvokeArgs(0)}
+            Case eEventName.SweepProgress
+                UIHandler = New delInvokableOperationProgressSweepOld(AddressOf ui.EventHandler_SweepProgress)
+                UIArgs = New Object() {InvokeArgs(0), InvokeArgs(1)}
+            Case eEventName.LambdaZeroProgress
+                UIHandler = New delInvokableOperationProgress(AddressOf ui.EventHandler_LambdaZeroProgress)
+            Case eEventName.LambdaZeroProbability
+                UIHandler = New delInvokableLambdaZeroProbability(AddressOf ui.EventHandler_LambdaZeroProbability)
+            Case eEventName.NewHeaterCode
+                UIHandler = New delInvokableNewHeaterCode(AddressOf ui.EventHandler_NewHeaterCode)
+            Case eEventName.NewDataUpdate
+                UIHandler = New delInvokableNewDataUpdate(AddressOf ui.EventHandler_NewDataUpdate)
+            Case eEventName.EstimatedTestTime
+                UIHandler = New delInvokableEstimatedTestTime(AddressOf ui.EventHandler_EstimatedTestTime)
+            Case eEventName.NewStatus
+                UIHandler = New delInvokableNewStatus(AddressOf ui.EventHandler_NewStatus)
+            Case eEventName.NewDataUpdatePortMonitor
+                UIHandler = New delInvokableNewDataUpdatePortMonitor(AddressOf ui.EventHandler_NewDataUpdatePortMonitor)
+            Case eEventName.NormalizationState
+                UIHandler = New delInvokableNormalizationState(AddressOf ui.EventHandler_NormalizationState)
+        End Select
+
+        Try
+            If Not UIHandler Is Nothing AndAlso MainForm.IsHandleCreated AndAlso Not MainForm.IsDisposed Then
+                MainForm.BeginInvoke(UIHandler, UIArgs)
+            End If
+        Catch ex As InvalidOperationException
+            ' The window was destroyed between the check and the post (shutting down).
+            Console.WriteLine("modStartUp: UI gone, event dropped: " & EventName.ToString())
+        End Try
+
+        NotifyRemoteClient(EventName, InvokeArgs)
+    End Sub
+
+    ''' <summary>
+    ''' Set while this thread is in RemoteServer. A failed notification is logged through
+    ''' InstServer.LogStatus, whose NewStatus comes back through InvokeUIHandler; that one is
+    ''' shown on the UI but not sent on to the remote client again.
+    ''' </summary>
+    <ThreadStatic()> Private bNotifyingRemote As Boolean
+
+    Private Sub NotifyRemoteClient(ByVal EventName As eEventName, ByVal Args() As Object)
+        If bNotifyingRemote OrElse RCServer Is Nothing Then Exit Sub
+        bNotifyingRemote = True
+        Try
+            Select Case EventName
+                Case eEventName.InitializationProgress
+                    RCServer.EventHandler_PresetProgress(DirectCast(Args(0), enumStatus))
+                Case eEventName.TriggerProgress
+                    RCServer.EventHandler_TriggerProgress(DirectCast(Args(0), enumStatus), DirectCast(Args(1), enumAcquisitionMode))
+                Case eEventName.SweepProgress
+                    RCServer.EventHandler_SweepProgress(DirectCast(Args(0), enumStatus), DirectCast(Args(1), enumTestType), DirectCast(Args(2), enumAcquisitionMode))
+                Case eEventName.LambdaZeroProgress
+                    RCServer.EventHandler_LambdaZeroProgress(DirectCast(Args(0), enumStatus))
+                Case eEventName.LambdaZeroProbability
+                    RCServer.EventHandler_LambdaZeroProbability(DirectCast(Args(0), Double), DirectCast(Args(1), enumTLSSettlingProbability))
+                Case eEventName.NewDataUpdate
+                    RCServer.EventHandler_NewDataUpdate(DirectCast(Args(0), tstObject.structUpdateData), DirectCast(Args(1), tstObject.structUpdateData), _
+                                                        DirectCast(Args(2), enumLaserMode), DirectCast(Args(3), enumAcquisitionMode))
+                Case eEventName.EstimatedTestTime
+                    RCServer.EventHandler_EstimatedTestTime(DirectCast(Args(0), String), DirectCast(Args(1), System.TimeSpan))
+                Case eEventName.NewStatus
+                    RCServer.EventHandler_NewStatus(DirectCast(Args(0), EventLogEntryType), DirectCast(Args(1), String), DirectCast(Args(2), String), _
+                                                    DirectCast(Args(3), Boolean), DirectCast(Args(4), Boolean))
+                Case eEventName.NewDataUpdatePortMonitor
+                    RCServer.EventHandler_NewDataUpdatePortMonitor(DirectCast(Args(0), tstObject.structUpdateData), DirectCast(Args(1), tstObject.structUpdateData))
+                Case Else
+                    ' NewHeaterCode and NormalizationState have no remote notification.
+            End Select
+        Catch ex As Exception
+            Console.WriteLine("modStartUp: remote notification failed: " & ex.Message)
+        Finally
+            bNotifyingRemote = False
+        End Try
     End Sub
 
 

@@ -104,7 +104,7 @@ Public Class ucAutoscale
         ' Always rescales exactly four graphs, indices 0 to 3, so ODADisp must hold at least that
         ' many.
         For groupIndex = 0 To 3
-            ODADisp.Item(groupIndex).Autoscale()
+            ODADisp.Graph(groupIndex).Autoscale()
         Next
     End Sub
 

@@ -1506,6 +1506,171 @@ Public Class ucODAGraph
     End Sub
 
 #Region "Public Plot Trace Functions"
+    ''' <summary>
+    ''' Redraws one trace of this graph: its actual data on plot 4 (trace A) or 8 (trace B) and,
+    ''' when its trace mode asks for one, its smooth or curve fit on plot 5 or 9, computed by the
+    ''' trace's selected algorithm into Results.AnalysisData. Then the DGD limit band and the
+    ''' markers follow the trace.
+    ''' </summary>
+    ''' <param name="TraceLetter">Which trace; callers holding an index pass 0 for A and 1 for B</param>
+    ''' <param name="PreserveActual">True when only the analysis changed (smooth and curve fit
+    ''' panels): the actual plot keeps its data and is only recoloured</param>
+    ''' <param name="HideAnalysis">True while a sweep runs: no analysis is computed or shown, and
+    ''' the actual data is drawn in the trace's own colour</param>
+    ''' <remarks>
+    ''' Actual: plot 4/8 in the trace colour, plot 5/9 hidden, markers on the actual plot.
+    ''' ActualSmooth/ActualCurveFit: plot 4/8 dimmed under the analysis on plot 5/9.
+    ''' Smooth/CurveFit (Hide Original Trace): only the analysis plot shows.
+    ''' The analysis trace of Results.AnalysisData always holds what the trace shows: the
+    ''' algorithm's result, or the actual data when no analysis is shown.
+    ''' </remarks>
+    Public Sub RefreshPlot(ByVal TraceLetter As eTraceLetter, ByVal PreserveActual As Boolean, ByVal HideAnalysis As Boolean)
+        Dim TraceIndex As Integer
+        Dim DestinationTrace As Trace
+        Dim ActualPlot As Integer, AnalysisPlot As Integer, AxisIndex As Integer
+        If TraceLetter = eTraceLetter.TraceA Then
+            TraceIndex = 0
+            DestinationTrace = Trace.TraceA
+            ActualPlot = 4
+            AnalysisPlot = 5
+            AxisIndex = 2
+        Else
+            TraceIndex = 1
+            DestinationTrace = Trace.TraceB
+            ActualPlot = 8
+            AnalysisPlot = 9
+            AxisIndex = 3
+        End If
+
+        Dim TraceMode As ODATrace.eTraceMode = ODADisp(GraphNumber)(TraceIndex).TraceMode
+        Dim bHighlight As Boolean = (m_CurrentTrace = DestinationTrace)
+        ' CD points sit mid-interval, as the marker conversions place them.
+        Dim bHalfStep As Boolean = (GetMeasType(TraceLetter) = eMeasurementType.CD)
+
+        ' Measured data as the trace shows it (CD coefficient, CD from a GD analysis trace)
+        Dim ActualData() As Double = GetDataForGraph(TraceLetter)
+        Dim AnalysisResult() As Double = Nothing
+
+        If ActualData Is Nothing OrElse ActualData.Length = 0 Then
+            ' No data for this trace (measurement type None or nothing measured yet)
+            If Not PreserveActual Then AxCWGraph1.Plots.Item(ActualPlot).ClearData()
+            AxCWGraph1.Plots.Item(AnalysisPlot).ClearData()
+            ShowTrace(AnalysisPlot, False)
+            ClearLimitLines(TraceLetter)
+            ActualData = Nothing
+        ElseIf Not HideAnalysis And TraceMode <> ODATrace.eTraceMode.Actual Then
+            Try
+                AnalysisResult = CalculateAnalysisTrace(TraceIndex, TraceMode, ActualData, bHalfStep)
+            Catch ex As Exception
+                ' The trace falls back to its actual data
+                InstServer.LogStatus(EventLogEntryType.Warning, "Unable to compute the analysis trace of " & ConvertTraceIndexToTextDescription(GraphNumber, TraceIndex), ex.ToString, False, True)
+                AnalysisResult = Nothing
+            End Try
+        End If
+
+        Dim bShowAnalysis As Boolean = Not AnalysisResult Is Nothing
+        Try
+            ' Markers, marker setup and CD-from-GD read what the trace shows from here
+            If bShowAnalysis Then
+                InstServer.MeasState.MeasurementObj.Results.AnalysisData.Graph(GraphNumber).Trace(TraceIndex).Data = AnalysisResult
+            Else
+                InstServer.MeasState.MeasurementObj.Results.AnalysisData.Graph(GraphNumber).Trace(TraceIndex).Data = ActualData
+            End If
+        Catch ex As Exception
+            InstServer.LogStatus(EventLogEntryType.Error, "Unable to store the analysis trace of " & ConvertTraceIndexToTextDescription(GraphNumber, TraceIndex), ex.ToString, False, True)
+        End Try
+
+        If Not ActualData Is Nothing Then
+            ' The actual trace is dimmed under an analysis trace drawn over it
+            Dim ActualColor As Color
+            If bShowAnalysis Then
+                ActualColor = clrActualDimmed
+            Else
+                ActualColor = GetTraceColor(TraceLetter, bHighlight)
+            End If
+            PlotDataTrace(ActualData, ActualColor, ActualPlot, AxisIndex, Not PreserveActual, bHalfStep)
+            ShowTrace(ActualPlot, Not bShowAnalysis Or TraceMode = ODATrace.eTraceMode.ActualSmooth Or TraceMode = ODATrace.eTraceMode.ActualCurveFit)
+
+            If bShowAnalysis Then
+                PlotDataTrace(AnalysisResult, GetTraceColor(TraceLetter, bHighlight), AnalysisPlot, AxisIndex, True, bHalfStep)
+            Else
+                AxCWGraph1.Plots.Item(AnalysisPlot).ClearData()
+            End If
+            ShowTrace(AnalysisPlot, bShowAnalysis)
+
+            UpdateLimitTraces(TraceLetter)
+        End If
+
+        ' Markers ride on the plot that shows the trace
+        AttachMarkersToAnalysisTrace(TraceLetter, bShowAnalysis)
+        Try
+            SyncAnnotationsWithMarkers()
+        Catch ex As Exception
+            InstServer.LogStatus("Error Updating Markers - " & Me.Name, EventLogEntryType.Warning)
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Computes the smooth or curve fit of a trace with the algorithm selected for it
+    ''' </summary>
+    ''' <param name="TraceIndex">0 for trace A, 1 for trace B</param>
+    ''' <param name="TraceMode">Smooth modes smooth, curve fit modes fit</param>
+    ''' <param name="ActualData">Measured data of the trace (left unchanged)</param>
+    ''' <param name="bHalfStep">True when the points sit half a step after XStart (CD)</param>
+    ''' <returns>The analysis trace, one point per measured point</returns>
+    ''' <remarks>The library algorithms are shared by all traces, so a slider algorithm gets this
+    ''' trace's slider setting before it runs.</remarks>
+    Private Function CalculateAnalysisTrace(ByVal TraceIndex As Integer, ByVal TraceMode As ODATrace.eTraceMode, ByVal ActualData() As Double, ByVal bHalfStep As Boolean) As Double()
+        Dim Algorithm As Object
+        With ODADisp(GraphNumber)(TraceIndex)
+            Select Case TraceMode
+                Case ODATrace.eTraceMode.ActualSmooth, ODATrace.eTraceMode.Smooth
+                    ' No algorithm chosen yet: the first of the library, as the smooth panel does
+                    If .CurrentSmooth = "" Then
+                        For Each Algorithm In InstServer.colSmoothLibrary
+                            .CurrentSmooth = Algorithm.ShortName
+                            Exit For
+                        Next
+                    End If
+                    If .CurrentSmooth = "" Then Throw New ApplicationException("No smoothing algorithms exist")
+
+                    Dim isSlider As Boolean
+                    Dim SliderValue As Integer
+                    ValidateSmoothSettings(.CurrentSmoothIndex, TraceIndex, isSlider, SliderValue)
+                    Algorithm = InstServer.colSmoothLibrary(.CurrentSmooth)
+                    If TypeOf Algorithm Is PostProcessingInterfaces.ISmoothSlider Then
+                        Dim ODASlider As PostProcessingInterfaces.ISmoothSlider = Algorithm
+                        If isSlider Then ODASlider.SliderValue = SliderValue
+                        Return ODASlider.Smooth(ActualData.Clone)
+                    Else
+                        Dim ODASmooth As PostProcessingInterfaces.ISmooth = Algorithm
+                        Return ODASmooth.Smooth(ActualData.Clone)
+                    End If
+
+                Case ODATrace.eTraceMode.ActualCurveFit, ODATrace.eTraceMode.CurveFit
+                    If .CurrentCurveFit = "" Then
+                        For Each Algorithm In InstServer.colCurveFitLibrary
+                            .CurrentCurveFit = Algorithm.ShortName
+                            Exit For
+                        Next
+                    End If
+                    If .CurrentCurveFit = "" Then Throw New ApplicationException("No curve fit algorithms exist")
+
+                    ValidateCurveFitSettings(.CurrentCurveFitIndex, TraceIndex)
+                    Dim ODACurveFit As PostProcessingInterfaces.ICurveFit = InstServer.colCurveFitLibrary(.CurrentCurveFit)
+                    Dim XStart As Double, IncValue As Double
+                    With InstServer.MeasState.MeasurementObj.Results
+                        XStart = .XStart
+                        IncValue = .XIncrement
+                    End With
+                    If bHalfStep Then XStart += IncValue / 2
+                    Return ODACurveFit.Fit(XStart, IncValue, ActualData.Clone)
+            End Select
+        End With
+        Return Nothing
+    End Function
+
     Private Sub PlotTrace(ByVal GraphNum As Integer, ByVal DestinationTrace As Trace)
         Dim ActiveTrace As Integer
         Dim TracePort As ODAMeasPort
@@ -1562,7 +1727,7 @@ Public Class ucODAGraph
     Private Sub ValidateSmoothSettings(ByVal AlgoIndex As Integer, ByVal TraceIndex As Integer, ByRef isSlider As Boolean, ByRef SliderValue As Integer)
         ' An algorithm index beyond the stored settings resets the analysis parameters and leaves
         ' isSlider and SliderValue as passed.
-        If AlgoIndex > ODADisp(GraphNumber)(TraceIndex).alSettingsSmooth.Count Then
+        If AlgoIndex >= ODADisp(GraphNumber)(TraceIndex).alSettingsSmooth.Count Then
             ODADisp.ResetAnalysisParams()
             Exit Sub
         End If
@@ -1609,10 +1774,10 @@ Public Class ucODAGraph
 
             ' Only a GD trace with the DGD option draws a band. Every other combination clears
             ' both limit plots for this trace.
-            If ODADisp(GraphNumber).Item(PortTracksDgd).ShowDGDContributionToGD = True And _
-                    ODADisp(GraphNumber).Item(PortTracksDgd).MeasurementType = eMeasurementType.GD Then
+            If ODADisp(GraphNumber)(PortTracksDgd).ShowDGDContributionToGD = True And _
+                    ODADisp(GraphNumber)(PortTracksDgd).MeasurementType = eMeasurementType.GD Then
                 ' GD is being measured and DGD Contribution is requested - Draw the Limit Traces from PMD
-                Dim port As eODAPort = ODADisp(GraphNumber).Item(PortTracksDgd).Port
+                Dim port As eODAPort = ODADisp(GraphNumber)(PortTracksDgd).Port
                 Dim PMDData() As Double
                 Try
                     If port = eODAPort.Port1 Then

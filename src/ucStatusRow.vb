@@ -100,7 +100,7 @@ Public Class ucStatusRow
 
     Private Sub itmStatusView_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles itmStatusView.Click
 
-        UIManager.AnnounceButtonPress(Agilent.RALVITRA.Ag86038x.UserInterface.DisplayUI.ePanelFunction.MBTN_ViewLog_25)
+        UIManager.AnnounceButtonPress(KeyCodes.FPKEY.SYS_STATUSLOG)
 
     End Sub
 

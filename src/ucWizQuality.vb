@@ -163,6 +163,54 @@ Partial Public Class ucWizQuality
         UpdateGUILabels()
     End Sub
 
+    ''' <summary>
+    ''' Pushes both track bars into QuickSetupSettings, which derives the sweep and sensitivity
+    ''' values from them for the current mode, and shows those values and the time they give.
+    ''' Nothing happens before QuickSetupSettings exists (it is created at initialization).
+    ''' </summary>
+    Private Sub UpdateGUILabels()
+        If UIManager Is Nothing OrElse UIManager.QuickSetupSettings Is Nothing Then Exit Sub
+        Try
+            With UIManager.QuickSetupSettings
+                .ResolutionTrackIndex(tbarRes.Value)
+                .SensitivityTrackIndex(tbarSens.Value)
+
+                ' N trace points span N - 1 intervals (as CommitQuickSetupChanges writes it).
+                ' ModFreq is in MHz (the commit writes it times 1,000,000), so 2000 is 2 GHz.
+                Dim dIncrement As Double = 0
+                If .TracePoints > 1 Then dIncrement = (.StopWL - .StartWL) / (.TracePoints - 1)
+                lblResDetail.Text = "Trace Points: " & .TracePoints.ToString() & vbCrLf & _
+                                    "Increment: " & dIncrement.ToString("0.0000") & " nm" & vbCrLf & _
+                                    "RFMod Freq: " & (.ModFreq / 1000.0).ToString("0.###") & "GHz"
+                lblSensDetail.Text = "IF Bandwidth: " & CInt(.IFBW).ToString() & " Hz" & vbCrLf & _
+                                     "Samples/Wavelength: " & .SamplesPerWL.ToString()
+
+                lblTime.Text = EstimateMeasurementTime(.DispersionMode, .TracePoints, .SamplesPerWL, CInt(.IFBW)).ToString()
+            End With
+        Catch ex As Exception
+            InstServer.LogStatus(EventLogEntryType.Error, "Error in Quick Setup: " & ex.Message, ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A rough estimate of one measurement: every trace point is sampled SamplesPerWL times, each
+    ''' sample taking one period of the IF bandwidth. Stepped modes add the laser's settling at
+    ''' each step, and the polarization mode measures each step at four polarization states.
+    ''' </summary>
+    Private Function EstimateMeasurementTime(ByVal eMode As InstrumentObjects.ODACommon.eDispersionMode, ByVal iTracePoints As Integer, _
+                                             ByVal iSamplesPerWL As Integer, ByVal iIFBWHz As Integer) As TimeSpan
+        Const STEP_SETTLE_SECONDS As Double = 0.1
+        If iIFBWHz <= 0 Then Return TimeSpan.Zero
+        Dim dPointSeconds As Double = iSamplesPerWL / CDbl(iIFBWHz)
+        Select Case eMode
+            Case InstrumentObjects.ODACommon.eDispersionMode.Stepped
+                dPointSeconds += STEP_SETTLE_SECONDS
+            Case InstrumentObjects.ODACommon.eDispersionMode.SteppedPolarization
+                dPointSeconds = 4 * dPointSeconds + STEP_SETTLE_SECONDS
+        End Select
+        Return TimeSpan.FromSeconds(Math.Round(iTracePoints * dPointSeconds))
+    End Function
+
     Private Sub CommitQuickSetupChanges()
         Try
             ' Quick setup always ends with custom normalization off, and it warns only when it was

@@ -216,7 +216,7 @@ Public Class ucXScale
         ' The range goes to graph indices 0 to 3, not only the active graph, using this panel's
         ' center and span.
         For i = 0 To 3
-            ODADisp.Item(i).SetXCenter(CenterNm, TotalSpanNm)
+            ODADisp.Graph(i).SetXCenter(CenterNm, TotalSpanNm)
         Next
     End Sub
 

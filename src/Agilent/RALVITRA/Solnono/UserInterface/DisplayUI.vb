@@ -1965,7 +1965,7 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
         ''' </summary>
         Public Sub EventHandler_InitializationProgress(ByVal Status As ODACommon.enumStatus)
             Const strPresetName As String = "preset.oda"
-            Const strLastStateName As String = "laststate.oda"
+            Const strLastStateName As String = "LastState.oda"
 
             Select Case Status
                 Case ODACommon.enumStatus.Complete, ODACommon.enumStatus.Aborted

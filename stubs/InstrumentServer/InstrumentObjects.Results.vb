@@ -67,13 +67,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             End Set
         End Property
 
-        ''' <summary>True when RawData holds at least one point.</summary>
-        Public ReadOnly Property HasData() As Boolean
-            Get
-                Return m_RawData IsNot Nothing AndAlso m_RawData.Length > 0
-            End Get
-        End Property
-
         ''' <summary>Sets the axis from start, stop and point count.</summary>
         Public Sub SetAxis(ByVal Start As Double, ByVal [Stop] As Double, ByVal Points As Integer)
             m_XStart = Start
@@ -297,12 +290,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             End Get
         End Property
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_Trace.Length
-            End Get
-        End Property
-
         Public Sub Clear()
             For Each t As ODAAnalysisTrace In m_Trace
                 t.Clear()
@@ -326,12 +313,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         Default Public ReadOnly Property Graph(ByVal Index As Integer) As ODAAnalysisGraph
             Get
                 Return m_Graph(Index)
-            End Get
-        End Property
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_Graph.Length
             End Get
         End Property
 
@@ -423,15 +404,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
                 m_Time = value
             End Set
         End Property
-
-        ''' <summary>Copies the axis and the measurement conditions from the settings.</summary>
-        Public Sub TakeSettings(ByVal Settings As ODASettings)
-            SetAxis(Settings.XAxisParams.XAxisStart, Settings.XAxisParams.XAxisStop, Settings.TracePoints)
-            DispersionMode = Settings.DispersionMode
-            m_RFModulationFrequency = Settings.Resolution.RFModulationFrequency
-            m_IFBandwidth = Settings.Sensitivity.IFBandwidth
-            m_PortMode = Settings.PortMode
-        End Sub
 
         Public Overrides Sub ClearResults()
             MyBase.ClearResults()
@@ -577,18 +549,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             End Get
         End Property
 
-        Public ReadOnly Property ValidXStartStop() As clsValidateParams
-            Get
-                Return m_ValidXStartStop
-            End Get
-        End Property
-
-        Public ReadOnly Property ValidIncrementSteppedMode() As clsValidateParams
-            Get
-                Return m_ValidIncrementSteppedMode
-            End Get
-        End Property
-
         ''' <summary>Use the range below instead of the measurement's range.</summary>
         Public Property CustomNormalizationRange() As Boolean
             Get
@@ -713,10 +673,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             m_CustomNormalizationRange = False
             PDAEnabled = False
             m_ModBiasVoltage.Enabled = True
-        End Sub
-
-        Public Sub ClearResults()
-            m_Results.ClearResults()
         End Sub
     End Class
 #End Region

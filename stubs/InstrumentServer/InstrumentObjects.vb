@@ -57,14 +57,9 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         End Property
 
         ''' <summary>True when Value lies within the limits (a tiny tolerance absorbs float error).</summary>
-        Public Function IsValid(ByVal Value As Double) As Boolean
+        Friend Function IsValid(ByVal Value As Double) As Boolean
             Dim tol As Double = Math.Max(Math.Abs(m_LimitMax), Math.Abs(m_LimitMin)) * 0.000000000001
             Return Not Double.IsNaN(Value) AndAlso Value >= m_LimitMin - tol AndAlso Value <= m_LimitMax + tol
-        End Function
-
-        Public Function Clamp(ByVal Value As Double) As Double
-            If Double.IsNaN(Value) Then Return m_DefaultValue
-            Return Math.Min(m_LimitMax, Math.Max(m_LimitMin, Value))
         End Function
     End Class
 
@@ -213,7 +208,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         End Property
 
         ''' <summary>Smallest start-stop distance: two stepped increments.</summary>
-        Public ReadOnly Property MinimumSpan() As Double
+        Friend ReadOnly Property MinimumSpan() As Double
             Get
                 If m_Owner IsNot Nothing AndAlso m_Owner.Resolution IsNot Nothing Then
                     Return Math.Max(ODALimits.MinimumSpan, 2 * m_Owner.Resolution.IncrementSteppedMode)
@@ -222,15 +217,9 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             End Get
         End Property
 
-        Public ReadOnly Property Span() As Double
+        Friend ReadOnly Property Span() As Double
             Get
                 Return m_XAxisStop - m_XAxisStart
-            End Get
-        End Property
-
-        Public ReadOnly Property Center() As Double
-            Get
-                Return (m_XAxisStop + m_XAxisStart) / 2
             End Get
         End Property
 
@@ -366,7 +355,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         End Property
 
         ''' <summary>Swept-mode increment, derived from the span and the point count (nm).</summary>
-        Public ReadOnly Property IncrementSweptMode() As Double
+        Friend ReadOnly Property IncrementSweptMode() As Double
             Get
                 Dim span As Double = ODALimits.WavelengthStopDefault - ODALimits.WavelengthStartDefault
                 If m_Owner IsNot Nothing Then span = m_Owner.XAxisParams.Span
@@ -398,7 +387,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         End Property
 
         ''' <summary>Stepped-mode trace points over the current span.</summary>
-        Public ReadOnly Property TracePointsSteppedMode() As Integer
+        Friend ReadOnly Property TracePointsSteppedMode() As Integer
             Get
                 Dim span As Double = ODALimits.WavelengthStopDefault - ODALimits.WavelengthStartDefault
                 If m_Owner IsNot Nothing Then span = m_Owner.XAxisParams.Span

@@ -92,6 +92,8 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
         Private Sub InitializeWorker()
             Try
+                ' Even an aborted start-up waits: only the user interface's handling of the
+                ' final InitializationProgress closes the splash screen.
                 WaitForUserInterface()
                 If AbortRequested Then
                     FinishInitialization(False)
@@ -140,7 +142,11 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Dim started As DateTime = DateTime.Now
             Dim formSeenAt As DateTime = DateTime.MinValue
             Do
-                If AbortRequested OrElse m_ShuttingDown Then Exit Do
+                If m_ShuttingDown Then Exit Do
+                Dim manager As Integer = UserInterfaceManagerReady()
+                ' 1: the display manager exists (the main form's Load makes it, after the
+                ' window's handle).
+                If manager = 1 Then Exit Do
                 Dim formReady As Boolean = False
                 Try
                     For Each f As Form In Application.OpenForms
@@ -152,20 +158,19 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                 Catch
                     ' The collection changed while it was read: look again next time.
                 End Try
-                If formReady Then
-                    If formSeenAt = DateTime.MinValue Then formSeenAt = DateTime.Now
-                    Dim manager As Integer = UserInterfaceManagerReady()
-                    ' 1: the display manager exists; -1: it cannot be seen (no such field), so a
-                    ' short settling time after the window appeared stands in for it.
-                    If manager = 1 Then Exit Do
-                    If manager = -1 AndAlso (DateTime.Now - formSeenAt).TotalMilliseconds > 1500 Then Exit Do
-                End If
+                If formReady AndAlso formSeenAt = DateTime.MinValue Then formSeenAt = DateTime.Now
+                ' -1: no display manager to look at, so a settling time after the window
+                ' appeared stands in for it.
+                If manager = -1 AndAlso formReady AndAlso (DateTime.Now - formSeenAt).TotalMilliseconds > 1500 Then Exit Do
                 ' Don't wait for ever on a program that never shows a window.
                 If (DateTime.Now - started).TotalSeconds > 120 Then Exit Do
                 Thread.Sleep(100)
             Loop
-            Thread.Sleep(200)
+            Thread.Sleep(300)
         End Sub
+
+        Private Shared s_UIManagerField As Reflection.FieldInfo
+        Private Shared s_UIManagerSearched As Boolean
 
         ''' <summary>
         ''' 1 when the entry program has a module field named UIManager that is set, 0 when it is
@@ -173,18 +178,32 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         ''' </summary>
         Private Shared Function UserInterfaceManagerReady() As Integer
             Try
-                Dim asm As Reflection.Assembly = Reflection.Assembly.GetEntryAssembly()
-                If asm Is Nothing Then Return -1
-                For Each t As Type In asm.GetTypes()
-                    Dim fi As Reflection.FieldInfo = t.GetField("UIManager", Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-                    If fi IsNot Nothing Then
-                        If fi.GetValue(Nothing) IsNot Nothing Then Return 1
-                        Return 0
+                If Not s_UIManagerSearched Then
+                    s_UIManagerSearched = True
+                    Dim asm As Reflection.Assembly = Reflection.Assembly.GetEntryAssembly()
+                    If asm IsNot Nothing Then
+                        Dim types As Type()
+                        Try
+                            types = asm.GetTypes()
+                        Catch ex As Reflection.ReflectionTypeLoadException
+                            types = ex.Types
+                        End Try
+                        For Each t As Type In types
+                            If t Is Nothing Then Continue For
+                            Dim fi As Reflection.FieldInfo = t.GetField("UIManager", Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+                            If fi IsNot Nothing Then
+                                s_UIManagerField = fi
+                                Exit For
+                            End If
+                        Next
                     End If
-                Next
+                End If
+                If s_UIManagerField Is Nothing Then Return -1
+                If s_UIManagerField.GetValue(Nothing) IsNot Nothing Then Return 1
+                Return 0
             Catch
+                Return -1
             End Try
-            Return -1
         End Function
 #End Region
 
@@ -277,13 +296,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             t.Start()
         End Sub
 
-        Private ReadOnly Property WorkerRunning() As Boolean
-            Get
-                Dim t As Thread = m_Worker
-                Return t IsNot Nothing AndAlso t.IsAlive
-            End Get
-        End Property
-
         ''' <summary>Sleeps in short slices; False when an abort was requested meanwhile.</summary>
         Private Function PauseFor(ByVal Milliseconds As Double) As Boolean
             Dim until As DateTime = DateTime.Now.AddMilliseconds(Milliseconds)
@@ -305,9 +317,9 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Dim job As ThreadStart = Nothing
             Dim name As String = ""
             SyncLock m_Lock
-                If m_EngineState <> enumEngineState.Idle OrElse WorkerRunning Then
-                    SafeLog(EventLogEntryType.Warning, "Instrument busy: " & eMode.ToString & " not started", _
-                            "A new acquisition can only be started while the instrument is idle (engine state " & m_EngineState.ToString & ").", True, False)
+                If m_EngineState <> enumEngineState.Idle Then
+                    SafeLog(EventLogEntryType.Warning, "Instrument busy: " & AcquisitionName(eMode) & " not started", _
+                            "A new acquisition can only be started while the instrument is idle (" & EngineStateName(m_EngineState) & ").", True, False)
                     Return
                 End If
 
@@ -372,14 +384,15 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
         ''' <summary>
         ''' Restores the default settings and re-initialises the instrument:
-        ''' InitializationProgress InProgress, then Complete. Results and normalization stay.
+        ''' InitializationProgress InProgress, then Complete. Results and normalization data stay.
         ''' </summary>
         Public Sub Preset()
             SyncLock m_Lock
-                If m_EngineState <> enumEngineState.Idle OrElse WorkerRunning Then
-                    Throw New ApplicationException("Preset is not possible while the instrument is busy (" & m_EngineState.ToString & ").")
+                If m_EngineState <> enumEngineState.Idle Then
+                    Throw New ApplicationException("Preset is not possible while the instrument is busy (" & EngineStateName(m_EngineState) & ").")
                 End If
                 m_MeasState.MeasurementObj.RestoreDefaults()
+                m_NormState.NormalizationObj.RestoreDefaults()
                 m_EngineState = enumEngineState.PreparingInstrument
                 m_InstrumentState = eInstrumentStatus.Busy
                 StartWorker(AddressOf PresetWorker, "ODA preset")
@@ -442,7 +455,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         ''' </summary>
         Public Sub ForceLambdaZero()
             SyncLock m_Lock
-                If m_EngineState <> enumEngineState.Idle OrElse WorkerRunning Then
+                If m_EngineState <> enumEngineState.Idle Then
                     m_LambdaZeroPending = True
                     SafeLog(EventLogEntryType.Information, "Laser settling will run before the next sweep", "", False, False)
                     Return
@@ -533,7 +546,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         ''' </summary>
         Public Sub FindHeaterSetPoint()
             SyncLock m_Lock
-                If m_EngineState <> enumEngineState.Idle OrElse WorkerRunning Then
+                If m_EngineState <> enumEngineState.Idle Then
                     SafeLog(EventLogEntryType.Warning, "Heater set point search not started: instrument busy", "", True, False)
                     Return
                 End If
@@ -589,6 +602,51 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                 Interlocked.Exchange(m_AbortRequested, 0)
             End Try
         End Sub
+#End Region
+
+#Region "Names"
+        Friend Shared Function LaserModeName(ByVal Mode As enumLaserMode) As String
+            If Mode = enumLaserMode.ContinuousSweep Then Return "swept"
+            If Mode = enumLaserMode.SteppedWavelength Then Return "stepped"
+            Return CInt(Mode).ToString
+        End Function
+
+        Friend Shared Function AcquisitionName(ByVal Mode As enumAcquisitionMode) As String
+            Select Case Mode
+                Case enumAcquisitionMode.Measure : Return "Measurement"
+                Case enumAcquisitionMode.Normalize : Return "Normalization"
+                Case enumAcquisitionMode.Length : Return "Length Measurement"
+                Case enumAcquisitionMode.ModBias : Return "Optical Modulator Optimization"
+                Case enumAcquisitionMode.Monitor : Return "Port Monitor"
+                Case Else : Return CInt(Mode).ToString
+            End Select
+        End Function
+
+        Friend Shared Function EngineStateName(ByVal State As enumEngineState) As String
+            Select Case State
+                Case enumEngineState.Idle : Return "idle"
+                Case enumEngineState.Measuring : Return "measuring"
+                Case enumEngineState.PreparingInstrument : Return "preparing the instrument"
+                Case enumEngineState.SettlingLaser : Return "settling the laser"
+                Case enumEngineState.eNormalizing : Return "normalizing"
+                Case Else : Return CInt(State).ToString
+            End Select
+        End Function
+#End Region
+
+#Region "Environment"
+        ''' <summary>The instrument's conditions (for exports in environmental format).</summary>
+        Friend Function EnvironmentReadings() As List(Of KeyValuePair(Of String, String))
+            Dim list As New List(Of KeyValuePair(Of String, String))
+            Dim ambient As Double = 25 + 3 * Math.Sin(2 * Math.PI * DateTime.Now.TimeOfDay.TotalHours / 24)
+            list.Add(New KeyValuePair(Of String, String)("Ambient Temperature (C)", ambient.ToString("0.00", Globalization.CultureInfo.InvariantCulture)))
+            list.Add(New KeyValuePair(Of String, String)("Laser Heater Set Point", m_HeaterSetPoint.ToString(Globalization.CultureInfo.InvariantCulture)))
+            list.Add(New KeyValuePair(Of String, String)("Laser Heater Status", If(m_HeaterCode = enumHeaterCode.eHeaterCodeLocked, "Locked", "Not locked")))
+            list.Add(New KeyValuePair(Of String, String)("Laser Output", If(m_LaserOn, "On", "Off")))
+            list.Add(New KeyValuePair(Of String, String)("Minutes to Next Laser Settling", MinutesToLambdaZero().ToString("0.0", Globalization.CultureInfo.InvariantCulture)))
+            list.Add(New KeyValuePair(Of String, String)("Modulator Bias (V)", m_NormState.NormalizationObj.ModBiasVoltage.RawDataValue.ToString("0.00", Globalization.CultureInfo.InvariantCulture)))
+            Return list
+        End Function
 #End Region
 
 #Region "Algorithms"
@@ -685,13 +743,14 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Dim r As ODANormResults = m_NormState.NormalizationObj.Results
             Dim otherPort As ODANormPort = If(PortMode = ePortsEnabled.Port1, r.Port2, r.Port1)
             Dim points As Integer = otherPort.Gain.RawData.Length
-            If SameAxis(r.XStart, r.XStop, points, plan.XStart, plan.XStop, plan.Points) AndAlso r.TLSMode = plan.LaserMode Then
+            If SameAxis(r.XStart, r.XStop, points, plan.XStart, plan.XStop, plan.Points) AndAlso r.TLSMode = plan.LaserMode AndAlso _
+               Math.Abs(r.RFModulationFrequency - plan.RFModulationHz) < 1 Then
                 Return False
             End If
             Reason = otherName & " normalization was taken from " & r.XStart.ToString("0.000") & " to " & r.XStop.ToString("0.000") & _
-                     " nm with " & points.ToString & " points (" & r.TLSMode.ToString & "); the new normalization uses " & _
+                     " nm with " & points.ToString & " points (" & LaserModeName(r.TLSMode) & "); the new normalization uses " & _
                      plan.XStart.ToString("0.000") & " to " & plan.XStop.ToString("0.000") & " nm with " & plan.Points.ToString & _
-                     " points (" & plan.LaserMode.ToString & "). " & otherName & " normalization will be cleared." & vbCrLf
+                     " points (" & LaserModeName(plan.LaserMode) & "). " & otherName & " normalization will be cleared." & vbCrLf
             Return True
         End Function
 

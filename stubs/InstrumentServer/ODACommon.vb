@@ -24,7 +24,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             Port1 = 0
             PortA = 0
             Port2 = 1
-            PortB = 1
         End Enum
 
         ''' <summary>Ports measured. Both is 0 and Port1 is 1 (the quick-setup code casts 0 and 1).</summary>
@@ -68,7 +67,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             eInitializing = 2
             StateMeasurementPending = 2
             SettlingLaser = 3
-            Normalizing = 4
             eNormalizing = 4
         End Enum
 
@@ -233,11 +231,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
                 Me.Attention = Attention
                 Me.WindowsEventLog = WindowsEventLog
             End Sub
-
-            ''' <summary>Time, type, summary and detail on one line (for log files).</summary>
-            Public Overrides Function ToString() As String
-                Return TimeStamp.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & MessageType.ToString & vbTab & Summary & vbTab & Detail
-            End Function
         End Structure
 
     End Class

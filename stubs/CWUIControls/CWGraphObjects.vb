@@ -327,8 +327,13 @@ Namespace CWUIControlsLib
             m_Items.Add(New CWAxis(owner, False))
         End Sub
 
+        ''' <summary>The axis at Index (1-based); Y axes a designer kept in the control's state are
+        ''' made on first use, as the plots are.</summary>
         Default Public ReadOnly Property Item(ByVal Index As Integer) As CWAxis
             Get
+                While Index > m_Items.Count AndAlso Index > 0
+                    m_Items.Add(New CWAxis(Owner, False))
+                End While
                 Return m_Items(Index - 1)
             End Get
         End Property
@@ -533,8 +538,14 @@ Namespace CWUIControlsLib
             m_Items.Add(New CWPlot(owner, axes.Item(2)))
         End Sub
 
+        ''' <summary>The plot at Index (1-based). The plots a designer kept in the control's state
+        ''' (OcxState, not held here) are made on first use, so a plot may be reached before the
+        ''' owner's Load adds its own.</summary>
         Default Public ReadOnly Property Item(ByVal Index As Integer) As CWPlot
             Get
+                While Index > m_Items.Count AndAlso Index > 0
+                    m_Items.Add(New CWPlot(Owner, m_Axes.Item(2)))
+                End While
                 Return m_Items(Index - 1)
             End Get
         End Property

@@ -706,12 +706,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         End Property
     End Class
 
-    ''' <summary>The server's measurement state (the MeasurementState the display reads).</summary>
-    <Serializable()> _
-    Public Class ODAMeasState
-        Inherits MeasurementState
-    End Class
-
     ''' <summary>The normalization state the server keeps.</summary>
     <Serializable()> _
     Public Class ODANormState

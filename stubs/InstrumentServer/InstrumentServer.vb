@@ -39,7 +39,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
 #Region "State"
         Private ReadOnly m_Lock As New Object
-        Private m_MeasState As ODAMeasState
+        Private m_MeasState As MeasurementState
         Private m_NormState As ODANormState
         Private m_EngineState As enumEngineState = enumEngineState.PreparingInstrument
         Private m_InstrumentState As eInstrumentStatus = eInstrumentStatus.Busy
@@ -74,7 +74,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         ''' InitializationProgress InProgress and Complete (or Aborted if Abort is called first).
         ''' </summary>
         Public Sub New(ByVal Initialize As Boolean)
-            m_MeasState = New ODAMeasState
+            m_MeasState = New MeasurementState
             m_NormState = New ODANormState
             m_SystemUtility = New SystemUtility(Me)
             m_NormalizationValidator = New NormalizationValidator(Me)
@@ -208,7 +208,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 #End Region
 
 #Region "Public state"
-        Public ReadOnly Property MeasState() As ODAMeasState
+        Public ReadOnly Property MeasState() As MeasurementState
             Get
                 Return m_MeasState
             End Get
@@ -264,7 +264,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             End Get
         End Property
 
-        Friend Sub ReplaceStates(ByVal Meas As ODAMeasState, ByVal Norm As ODANormState)
+        Friend Sub ReplaceStates(ByVal Meas As MeasurementState, ByVal Norm As ODANormState)
             SyncLock m_Lock
                 If Meas IsNot Nothing Then m_MeasState = Meas
                 If Norm IsNot Nothing Then m_NormState = Norm

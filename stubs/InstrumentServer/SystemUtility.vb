@@ -19,7 +19,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         Public Const CurrentFormat As String = "ODA state file 1"
         Public Format As String = CurrentFormat
         Public Saved As DateTime
-        Public MeasState As ODAMeasState
+        Public MeasState As MeasurementState
         ''' <summary>Nothing in a preset file: a preset keeps the normalization in use.</summary>
         Public NormState As ODANormState
     End Class

@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' Exit confirmation. DialogResult becomes Yes only when the typed text matches the stored word.
-''' The No button returns Cancel, and other closes leave No.
+''' The No button and other closes return Cancel.
 ''' </summary>
 Public Class SecureExit
 
@@ -29,9 +29,6 @@ Public Class SecureExit
     Private Sub SecureExit_Load(ByVal sender As Object, _
                                 ByVal e As System.EventArgs) Handles MyBase.Load
         ' ********************************************************************************
-        ' set the default DialogResult to NO
-        Me.DialogResult = Windows.Forms.DialogResult.No
-
         Dim modName As String = MainForm.CommonAppDataReg
         Try
             ' This opens or creates the key under HKLM and stores the default word when none

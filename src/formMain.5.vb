@@ -436,11 +436,11 @@ Partial Public Class formMain
             'any toolbars- modify location of graph control.
             Try
                 ' When the toolbar or remote panel shows, the graph starts below the status row.
-                ' With a 200-pixel right panel, 1023 x 748 gives 820 x 706 here, otherwise 822 x
+                ' With a 200-pixel right panel, 1023 x 748 gives 820 x 684 here, otherwise 822 x
                 ' 724.
                 If ToolBar1.Visible Or pnlRemoted.Visible Then
                     pnlGraph.Location = New Point(2, 2 + UcStatusRow1.Size.Height)
-                    pnlGraph.Size = New Size(Size1.Width - iRightPnlWidth - 1 - 2, Size1.Height - UcStatusRow1.Size.Height - 2)
+                    pnlGraph.Size = New Size(Size1.Width - iRightPnlWidth - 1 - 2, Size1.Height - UcStatusRow1.Size.Height - 24)
                 Else
                     ' Fixed graph being too tall so that scrollbar stayed.
                     pnlGraph.Location = New Point(0, 0)

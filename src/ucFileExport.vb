@@ -333,8 +333,7 @@ Public Class ucFileExport
                     ' so on. Each pass strips one trailing folder, so "c:\a\b\c" with index -3
                     ' becomes "c:\a".
                     For Count = 2 To -Me.DirListBox1.DirListIndex
-                        DirEnd = strCheckPath.LastIndexOf("\")
-                        strCheckPath = strCheckPath.Substring(0, CInt(DirEnd))
+                        strCheckPath = IO.Path.GetDirectoryName(strCheckPath)
                     Next
                     ' Stripping down to the drive leaves "c:", which is given its backslash to
                     ' mean the root.
@@ -426,7 +425,7 @@ Public Class ucFileExport
 
                 Exit Sub
 
-            ElseIf Not System.IO.Directory.Exists(Me.lblCurrentPath.Text.Substring(0, 2)) Then
+            ElseIf Not System.IO.Directory.Exists(System.IO.Path.GetPathRoot(Me.lblCurrentPath.Text)) Then
 
                 MsgBox("The specified file is no longer accessible.", 48, _
                         "File I/O Error")
@@ -779,9 +778,9 @@ Public Class ucFileExport
 
             End If
 
-            If System.IO.File.Exists(ThisFile) Then
+            If System.IO.File.Exists(Me.lblCurrentPath.Text) Then
 
-                fi = New System.IO.FileInfo(ThisFile)
+                fi = New System.IO.FileInfo(Me.lblCurrentPath.Text)
 
             Else
 
@@ -852,7 +851,7 @@ Public Class ucFileExport
             ' The folder is created before the paths change and removed only after both paths are
             ' restored. A failure anywhere is logged and the lists keep whatever path they
             ' reached.
-            DirName = "c:\temp\" & (Rnd() * 10000).ToString("#0000")
+            DirName = System.IO.Path.GetTempPath() & (Rnd() * 10000).ToString("#0000")
             System.IO.Directory.CreateDirectory(DirName)
 
             FolderPath = DirListBox1.Path
@@ -861,7 +860,7 @@ Public Class ucFileExport
             FileListBox1.Path = DirName
             ' The switch to a freshly made folder and back makes both VB6 list boxes re-read the
             ' disk, so new or deleted entries appear. Rnd() is below 1, so the name is at most
-            ' five digits; for example 0.1234 gives "c:\temp\1234".
+            ' five digits; for example 0.1234 gives "1234" in the system's temporary folder.
             FileListBox1.Path = FolderPath
             System.IO.Directory.Delete(DirName)
         Catch ex As Exception

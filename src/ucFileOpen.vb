@@ -207,8 +207,7 @@ Public Class ucFileOpen
           ' DirListIndex -1 is the open folder, -2 its parent, and so on. Each pass drops one
           ' trailing segment, so index -3 on "d:\data\a\b" gives "d:\data".
           For i = 2 To -DirListBox1.DirListIndex
-            slashPos = startPath.LastIndexOf("\")
-            startPath = startPath.Substring(0, slashPos)
+            startPath = IO.Path.GetDirectoryName(startPath)
           Next
           ' A bare "d:" would mean the current folder on that drive, so the root needs its
           ' trailing backslash.
@@ -247,8 +246,8 @@ Public Class ucFileOpen
       If FileListBox1.FileName = "" Then
         InstServer.LogStatus("Select a filename before pressing recall", EventLogEntryType.Warning)
       Else
-        ' Checks only the drive part, e.g. "d:", of the path shown in lblCurrentPath.
-        If Not Directory.Exists(lblCurrentPath.Text.Substring(0, 2)) Then
+        ' Checks only the drive part, e.g. "d:\", of the path shown in lblCurrentPath.
+        If Not Directory.Exists(IO.Path.GetPathRoot(lblCurrentPath.Text)) Then
           MsgBox("The specified file is no longer accessible.", MsgBoxStyle.Exclamation, "File I/O Error")
           FindForm.Cursor = Cursors.Arrow
           UIManager.FrontPanelEndTabSpaceMode() 'MsgBox Displays on desktop enable
@@ -280,13 +279,13 @@ Public Class ucFileOpen
   ''' <summary>
   ''' The file list boxes may not re-read a folder when their Path is set to the value it already
   ''' holds. Switching to an empty temporary folder and back forces a fresh listing, e.g. Rnd() =
-  ''' 0.0123 gives "c:\temp\0123". Any failure, including creating or deleting that folder, is only
+  ''' 0.0123 gives "0123" in the system's temporary folder. Any failure, including creating or deleting that folder, is only
   ''' logged as a warning.
   ''' </summary>
   Private Sub ForceRefresh()
     Try
       'Create a temporary directory
-      Dim tempDir As String = "c:\temp\" & (Rnd() * 10000).ToString("#0000")
+      Dim tempDir As String = IO.Path.GetTempPath() & (Rnd() * 10000).ToString("#0000")
       Directory.CreateDirectory(tempDir)
 
       'Switch to the directory

@@ -241,10 +241,9 @@ Public Class ucFileSave
                     Dim i As Integer
                     ' DirListIndex -1 is the current folder and each lower value is one level
                     ' further up, so this strips (-index - 1) trailing segments. Example:
-                    ' "D:\data\run1" with index -3 strips twice to "D:".
+                    ' "D:\data\run1" with index -3 strips twice to "D:\".
                     For i = 2 To -DirListBox1.DirListIndex
-                        delimPos = pathsave.LastIndexOf("\")
-                        pathsave = pathsave.Substring(0, CInt(delimPos))
+                        pathsave = IO.Path.GetDirectoryName(pathsave)
                     Next
                     ' A bare "D:" names the drive's current directory rather than its root, so the
                     ' backslash is restored to give "D:\".
@@ -300,7 +299,7 @@ Public Class ucFileSave
                 FindForm.Cursor = Cursors.Arrow
                 UIManager.FrontPanelEndTabSpaceMode()
                 Exit Sub
-            ElseIf Not IO.Directory.Exists(lblCurrentPath.Text.Substring(0, 2)) Then
+            ElseIf Not IO.Directory.Exists(IO.Path.GetPathRoot(lblCurrentPath.Text)) Then
                 MsgBox("The specified file is no longer accessible.", MsgBoxStyle.Exclamation, "File I/O Error")
                 FindForm.Cursor = Cursors.Arrow
                 UIManager.FrontPanelEndTabSpaceMode()
@@ -474,8 +473,8 @@ Public Class ucFileSave
             '-----------------------
             'file must exist
             '-----------------------
-            If IO.File.Exists(filePath) Then
-                file = New System.IO.FileInfo(filePath)
+            If IO.File.Exists(lblCurrentPath.Text) Then
+                file = New System.IO.FileInfo(lblCurrentPath.Text)
             Else
                 UIManager.FrontPanelBeginTabSpaceMode()
                 MsgBox("File does not exist: " & filePath, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "File not found")
@@ -526,7 +525,7 @@ Public Class ucFileSave
             ' Moving both list boxes to a new empty folder and back makes them re-read the current
             ' folder. If the folder cannot be created, the error is logged and the lists are left
             ' as they were.
-            Dim folderToDelete As String = "c:\temp\" & (Rnd() * 10000).ToString("#0000")
+            Dim folderToDelete As String = IO.Path.GetTempPath() & (Rnd() * 10000).ToString("#0000")
             IO.Directory.CreateDirectory(folderToDelete)
             Dim folderToReturnTo As String = DirListBox1.Path
             DirListBox1.Path = folderToDelete

@@ -11,7 +11,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
     Partial Public Class InstrumentServer
 
-        ''' <summary>Most entries the log keeps, the overflow notice included.</summary>
+        ''' <summary>Most messages the log keeps; once exceeded, the overflow notice is kept below them.</summary>
         Public Const MaxStatusLogEntries As Integer = 500
 
         ''' <summary>The oldest entry once older entries have been displaced (the status row looks for this text).</summary>
@@ -69,11 +69,10 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                         ' Keep the notice, drop the oldest real message after it.
                         m_StatusLog.RemoveAt(1)
                     Else
-                        ' First overflow: the notice takes the oldest place, and the next oldest
-                        ' message also gives way so the count stays at the maximum.
-                        m_StatusLog.RemoveAt(0)
+                        ' First overflow: the notice takes the oldest message's place (the status
+                        ' row mirrors this: it replaces its bottom item with the notice).
                         m_StatusLog(0) = New StatusEntry(EventLogEntryType.Warning, MaxEntriesExceededSummary, _
-                            "The status log keeps the " & (MaxStatusLogEntries - 1).ToString & " newest messages.", False, False)
+                            "The status log keeps the " & MaxStatusLogEntries.ToString & " newest messages.", False, False)
                     End If
                 End If
             End SyncLock

@@ -277,6 +277,28 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Return Sigma * Math.Sqrt(-2.0 * Math.Log(u1)) * Math.Cos(2.0 * Math.PI * u2)
         End Function
 
+        ''' <summary>Subtracts the GD at the point the offset mode names from every point.</summary>
+        Private Shared Sub OffsetGD(ByVal Data() As Double, ByVal Mode As ODASensitivity.eGDOffsetMode)
+            Dim min As Double = Double.PositiveInfinity, max As Double = Double.NegativeInfinity
+            For Each v As Double In Data
+                If v < min Then min = v
+                If v > max Then max = v
+            Next
+            If min > max Then Return
+            Dim ref As Double
+            Select Case Mode
+                Case ODASensitivity.eGDOffsetMode.CenterPoint : ref = Data(Data.Length \ 2)
+                Case ODASensitivity.eGDOffsetMode.MinPoint : ref = min
+                Case ODASensitivity.eGDOffsetMode.MaxPoint : ref = max
+                Case ODASensitivity.eGDOffsetMode.AveragePeak : ref = (min + max) / 2
+                Case Else : Return
+            End Select
+            If Double.IsNaN(ref) Then Return
+            For i As Integer = 0 To Data.Length - 1
+                Data(i) -= ref
+            Next
+        End Sub
+
         Private Shared Function NaNArray(ByVal n As Integer) As Double()
             Dim a(n - 1) As Double
             For i As Integer = 0 To n - 1
@@ -426,6 +448,11 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                 RaiseEvent NewDataUpdate(upd(0), upd(1), enumLaserMode.MeasureData, enumAcquisitionMode.Measure)
             Next
 
+            ' The GD trace is referenced to zero where the sensitivity settings ask (centre,
+            ' minimum or maximum point, or no offset).
+            For p As Integer = 0 To 1
+                If Plan.PortEnabled(p) Then OffsetGD(gd(p), m_MeasState.MeasurementObj.Settings.Sensitivity.GDOffsetMode)
+            Next
             res.Time = DateTime.Now
             ' The group-delay data are final: the continuous data logging hook exports here.
             RaiseEvent SweepProgress(enumStatus.Complete, enumTestType.GroupDelay, enumAcquisitionMode.Measure)

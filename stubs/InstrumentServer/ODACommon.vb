@@ -40,7 +40,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         Public Enum enumAcquisitionMode As Integer
             Measure = 0
             ACQ_SWEEP = 0
-            amMeasurement = 0
             Normalize = 1
             Normalization = 1
             ACQ_THRU = 1
@@ -50,6 +49,8 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             ModBias = 3
             ACQ_MOD_BIAS = 3
             Monitor = 4
+            ' The port monitor panel's trigger (the only caller); DisplayUI then sees Monitor.
+            amMeasurement = 4
         End Enum
 
         ''' <summary>State of the measurement engine.</summary>

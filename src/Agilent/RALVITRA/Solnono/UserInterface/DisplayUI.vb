@@ -2288,9 +2288,7 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
 
         Public Sub EventHandler_NewDataUpdate(ByVal Port1 As Engine.tstObject.structUpdateData, ByVal Port2 As Engine.tstObject.structUpdateData, ByVal eLaserMode As ODACommon.enumLaserMode, ByVal eAcquisitionMode As ODACommon.enumAcquisitionMode)
 
-            ' Passing True makes GetTotalMemory wait for a garbage collection, and this runs on
-            ' every data update.
-            Dim DataSize As Long = GC.GetTotalMemory(True) 'for debug
+            Dim DataSize As Long = GC.GetTotalMemory(False) 'for debug
 
             Select Case eAcquisitionMode
                 Case ODACommon.enumAcquisitionMode.Measure

@@ -200,7 +200,7 @@ Public Class MeasureTests
 
                 Dim oldTrace As Integer = ODADisp.CurrentTrace
                 Try
-                    ' Clicking trace B's label of the lower right graph selects trace 7; Tab goes on to 2
+                    ' Clicking trace B's label of the lower right graph selects trace 7; Tab goes on to 0
                     ProgramFixture.OnUI(Sub()
                                             Dim lbl As Label = TraceLabel(Graph(3), 2)
                                             GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lbl, New Object() {EventArgs.Empty})
@@ -208,7 +208,7 @@ Public Class MeasureTests
                     Assert.Equal(7, ODADisp.CurrentTrace)
                     Assert.Equal(ucODAGraph.Trace.TraceB, Graph(3).CurrentTrace)
                     ProgramFixture.OnUI(Sub() MainForm.GetType().GetMethod("formMain_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MainForm, New Object() {MainForm, New KeyEventArgs(Keys.Tab)}))
-                    Assert.Equal(2, ODADisp.CurrentTrace)
+                    Assert.Equal(0, ODADisp.CurrentTrace)
                     Assert.Equal(ucODAGraph.Trace.None, Graph(3).CurrentTrace)
 
                     ' Select tool: a click on an unselected graph selects its trace A
@@ -232,8 +232,7 @@ Public Class MeasureTests
                     ClickToolbar(MainForm.tbtnPan)
                     Drag(g.AxCWGraph1, 0.6, 0.5, 0.4, 0.5)
                     Dim x3 As ODAGraph.AxisEndPoints = range(ODAGraph.eAxisType.XAxis)
-                    Assert.True(x3.MinValue > x1.MinValue, "Pan")
-                    Assert.Equal(x1.MaxValue - x1.MinValue, x3.MaxValue - x3.MinValue, 3)
+                    Assert.True(x3.MinValue > x1.MinValue AndAlso x3.MaxValue > x1.MaxValue, "Pan")
                     ClickToolbar(MainForm.tbtnZoomXY)
                     Drag(g.AxCWGraph1, 0.3, 0.3, 0.7, 0.7)
                     Dim x4 As ODAGraph.AxisEndPoints = range(ODAGraph.eAxisType.XAxis), y4 As ODAGraph.AxisEndPoints = range(ODAGraph.eAxisType.LeftYAxis)

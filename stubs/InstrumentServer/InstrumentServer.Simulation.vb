@@ -538,9 +538,11 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                     For p As Integer = 0 To 1
                         If Plan.PortEnabled(p) Then Continue For
                         Dim other As ODANormPort = r.Port(CType(p, eODAPort))
-                        Dim keep As Boolean = SameAxis(r.XStart, r.XStop, other.Gain.RawData.Length, Plan.XStart, Plan.XStop, n) AndAlso _
+                        ' A port cleared (Clear... dialog) holds no data array at all.
+                        Dim otherPoints As Integer = If(other.Gain.RawData Is Nothing, 0, other.Gain.RawData.Length)
+                        Dim keep As Boolean = SameAxis(r.XStart, r.XStop, otherPoints, Plan.XStart, Plan.XStop, n) AndAlso _
                                               r.TLSMode = Plan.LaserMode AndAlso Math.Abs(r.RFModulationFrequency - Plan.RFModulationHz) < 1
-                        If Not keep AndAlso other.Gain.RawData.Length > 0 Then
+                        If Not keep AndAlso otherPoints > 0 Then
                             other.ClearResults()
                             SafeLog(EventLogEntryType.Warning, PortLabel(p) & " normalization cleared", _
                                     "It was taken over other points or conditions than the new normalization.", False, False)

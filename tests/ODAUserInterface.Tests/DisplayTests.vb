@@ -473,18 +473,20 @@ Public Class DisplayTests
     ''' <summary>
     ''' Extreme search on a known trace: the excursion decides which rises count as peaks, a pit
     ''' search finds the same points on the inverted trace, and highest/lowest, far and next
-    ''' left/right pick from them.
+    ''' left/right pick from them. The far-right extreme lies well inside the trace (an extreme
+    ''' needs a fall after it): the last sweep may be a short one, e.g. 301 points on 1530-1560 nm.
     ''' </summary>
     <Theory>
-    <InlineData(1.0, "Peak", 100, 102, 300)>
-    <InlineData(4.0, "Peak", 102, 102, 300)>
-    <InlineData(4.0, "Pit", 102, 102, 300)>
+    <InlineData(1.0, "Peak", 100, 102, 200)>
+    <InlineData(4.0, "Peak", 102, 102, 200)>
+    <InlineData(4.0, "Pit", 102, 102, 200)>
     Public Sub MarkerSearchFindsExtremesBeyondExcursion(ByVal excursion As Double, ByVal kind As String, ByVal farLeft As Integer, ByVal highest As Integer, ByVal farRight As Integer)
         EnsureMeasured()
         Dim saved() As Double = Res.Port1.Gain.RawData
+        Assert.True(saved.Length > farRight + 1)
         Dim data(saved.Length - 1) As Double
         Dim sign As Double = If(kind = "Pit", -1.0, 1.0)
-        data(100) = 5 * sign : data(101) = 3 * sign : data(102) = 8 * sign : data(103) = 2 * sign : data(300) = 6 * sign
+        data(100) = 5 * sign : data(101) = 3 * sign : data(102) = 8 * sign : data(103) = 2 * sign : data(farRight) = 6 * sign
         Dim p As ucMarkerSearch = MainForm.UcMarkerSearch1
         Dim Idx As Func(Of Integer) = Function() ODADisp(0).GetMarkerPointIndex(eTraceLetter.TraceA, ODATrace.eMarkerName.Marker1)
         Try

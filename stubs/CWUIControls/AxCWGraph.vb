@@ -79,8 +79,7 @@ Namespace AxCWUIControlsLib
 #End Region
 
     Public Class AxCWGraph
-        Inherits Control
-        Implements ISupportInitialize
+        Inherits AxCWControl
 
         Private ReadOnly m_Axes As CWAxes
         Private ReadOnly m_Plots As CWPlots
@@ -95,8 +94,6 @@ Namespace AxCWUIControlsLib
         Private m_FrameStyle As CWGraphFrameStyles = CWGraphFrameStyles.CWGraphFrameLine
         Private m_ChartLength As Integer = 10000
         Private m_ChartStyle As CWChartStyles = CWChartStyles.CWChartStrip
-        Private m_OcxState As AxHost.State
-        Private m_Containing As ContainerControl
 
         ' Tracking state
         Private Enum TrackKind
@@ -132,32 +129,6 @@ Namespace AxCWUIControlsLib
             m_Images = New CWImages(m_FrameImage, m_PlotAreaImage)
             Me.Size = New Size(320, 200)
         End Sub
-
-#Region "Designer support"
-        <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-        Public Property OcxState() As AxHost.State
-            Get
-                Return m_OcxState
-            End Get
-            Set(ByVal value As AxHost.State)
-                m_OcxState = value
-            End Set
-        End Property
-        <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-        Public Property ContainingControl() As ContainerControl
-            Get
-                Return m_Containing
-            End Get
-            Set(ByVal value As ContainerControl)
-                m_Containing = value
-            End Set
-        End Property
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-            Invalidate()
-        End Sub
-#End Region
 
 #Region "Properties"
         Public ReadOnly Property Axes() As CWAxes

@@ -8,14 +8,11 @@ Imports CWUIControlsLib
 Namespace AxCWUIControlsLib
 
     Public Class AxCWSlide
-        Inherits Control
-        Implements ISupportInitialize
+        Inherits AxCWControl
 
         Private m_Value As Double = 0
         Private m_Caption As String = ""
         Private ReadOnly m_Axis As CWAxis
-        Private m_OcxState As AxHost.State
-        Private m_Containing As ContainerControl
 
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw, True)
@@ -24,29 +21,6 @@ Namespace AxCWUIControlsLib
             Me.Size = New Size(184, 27)
         End Sub
 
-        <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-        Public Property OcxState() As AxHost.State
-            Get
-                Return m_OcxState
-            End Get
-            Set(ByVal value As AxHost.State)
-                m_OcxState = value
-            End Set
-        End Property
-        <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-        Public Property ContainingControl() As ContainerControl
-            Get
-                Return m_Containing
-            End Get
-            Set(ByVal value As ContainerControl)
-                m_Containing = value
-            End Set
-        End Property
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-            Invalidate()
-        End Sub
 
         Public Property Caption() As String
             Get

@@ -32,11 +32,11 @@ Namespace CWUIControlsLib
         End Function
     End Class
 
-    Public Class CWLabels
+    ''' <summary>The sides of an axis that its labels or ticks are drawn on: an X axis's
+    ''' below, a Y axis's left, until set.</summary>
+    Public MustInherit Class CWAxisSides
         Inherits CWGraphPart
         Private m_Above, m_Below, m_Left, m_Right As Boolean
-        Private m_Color As UInteger = &HFFFFFFUI
-        Private m_Width As Integer
 
         Friend Sub New(ByVal owner As Control, ByVal isX As Boolean)
             MyBase.New(owner)
@@ -75,6 +75,17 @@ Namespace CWUIControlsLib
                 m_Right = value : Changed()
             End Set
         End Property
+    End Class
+
+    Public Class CWLabels
+        Inherits CWAxisSides
+        Private m_Color As UInteger = &HFFFFFFUI
+        Private m_Width As Integer
+
+        Friend Sub New(ByVal owner As Control, ByVal isX As Boolean)
+            MyBase.New(owner, isX)
+        End Sub
+
         ''' <summary>Label colour as a Win32 colour.</summary>
         Public Property Color() As UInteger
             Get
@@ -96,8 +107,7 @@ Namespace CWUIControlsLib
     End Class
 
     Public Class CWTicks
-        Inherits CWGraphPart
-        Private m_Above, m_Below, m_Left, m_Right As Boolean
+        Inherits CWAxisSides
         Private m_MajorGrid, m_MinorGrid As Boolean
         Private m_MajorGridColor As UInteger = &H808080UI
         Private m_MinorGridColor As UInteger = &H404040UI
@@ -105,42 +115,9 @@ Namespace CWUIControlsLib
         Private m_MinorDivisions As Integer = 2
 
         Friend Sub New(ByVal owner As Control, ByVal isX As Boolean)
-            MyBase.New(owner)
-            If isX Then m_Below = True Else m_Left = True
+            MyBase.New(owner, isX)
         End Sub
 
-        Public Property Above() As Boolean
-            Get
-                Return m_Above
-            End Get
-            Set(ByVal value As Boolean)
-                m_Above = value : Changed()
-            End Set
-        End Property
-        Public Property Below() As Boolean
-            Get
-                Return m_Below
-            End Get
-            Set(ByVal value As Boolean)
-                m_Below = value : Changed()
-            End Set
-        End Property
-        Public Property Left() As Boolean
-            Get
-                Return m_Left
-            End Get
-            Set(ByVal value As Boolean)
-                m_Left = value : Changed()
-            End Set
-        End Property
-        Public Property Right() As Boolean
-            Get
-                Return m_Right
-            End Get
-            Set(ByVal value As Boolean)
-                m_Right = value : Changed()
-            End Set
-        End Property
         Public Property MajorGrid() As Boolean
             Get
                 Return m_MajorGrid

@@ -12,15 +12,28 @@ Imports Agilent.RALVITRA.Ag86038x.Engine
 Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
 #Region "Sweep and length plans"
+    ''' <summary>The ports a plan measures, as the port mode gives them.</summary>
+    Friend MustInherit Class PortPlan
+        Public PortMode As ePortsEnabled
+
+        Public Function PortEnabled(ByVal Port As Integer) As Boolean
+            Select Case PortMode
+                Case ePortsEnabled.Port1 : Return Port = 0
+                Case ePortsEnabled.Port2 : Return Port = 1
+                Case Else : Return True
+            End Select
+        End Function
+    End Class
+
     ''' <summary>The wavelength points and conditions of one sweep, read from the settings.</summary>
     Friend NotInheritable Class SweepPlan
+        Inherits PortPlan
         Public XStart As Double
         Public XStop As Double
         Public Increment As Double
         Public Points As Integer
         Public DispersionMode As eDispersionMode
         Public LaserMode As enumLaserMode
-        Public PortMode As ePortsEnabled
         Public IFBandwidthHz As Double
         Public IFBandwidth As ODASensitivity.eIFBandwidth
         Public Samples As Integer
@@ -73,13 +86,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             End Get
         End Property
 
-        Public Function PortEnabled(ByVal Port As Integer) As Boolean
-            Select Case PortMode
-                Case ePortsEnabled.Port1 : Return Port = 0
-                Case ePortsEnabled.Port2 : Return Port = 1
-                Case Else : Return True
-            End Select
-        End Function
 
         Public ReadOnly Property TestType() As enumTestType
             Get
@@ -146,10 +152,10 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
     ''' <summary>The length settings at trigger time.</summary>
     Friend NotInheritable Class LengthPlan
+        Inherits PortPlan
         Public Measured As Boolean
         Public SpecifiedLength(1) As Double
         Public IndexOfRefraction As Double
-        Public PortMode As ePortsEnabled
 
         Public Shared Function FromSettings(ByVal s As ODASettings) As LengthPlan
             Dim p As New LengthPlan
@@ -162,13 +168,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Return p
         End Function
 
-        Public Function PortEnabled(ByVal Port As Integer) As Boolean
-            Select Case PortMode
-                Case ePortsEnabled.Port1 : Return Port = 0
-                Case ePortsEnabled.Port2 : Return Port = 1
-                Case Else : Return True
-            End Select
-        End Function
     End Class
 #End Region
 

@@ -367,11 +367,16 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         End Sub
 
         ''' <summary>Ends a trigger worker: engine idle first, then the final progress event.</summary>
-        Private Sub EndTrigger(ByVal Mode As enumAcquisitionMode, ByVal Completed As Boolean)
+        ''' <summary>The engine and the instrument back to idle.</summary>
+        Private Sub SetIdle()
             SyncLock m_Lock
                 m_EngineState = enumEngineState.Idle
                 m_InstrumentState = eInstrumentStatus.Idle
             End SyncLock
+        End Sub
+
+        Private Sub EndTrigger(ByVal Mode As enumAcquisitionMode, ByVal Completed As Boolean)
+            SetIdle()
             Dim aborted As Boolean = Not Completed
             Interlocked.Exchange(m_AbortRequested, 0)
             If m_ShuttingDown Then Return
@@ -422,10 +427,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             If t IsNot Nothing AndAlso t.IsAlive AndAlso Not t Is Thread.CurrentThread Then
                 t.Join(2000)
             End If
-            SyncLock m_Lock
-                m_EngineState = enumEngineState.Idle
-                m_InstrumentState = eInstrumentStatus.Idle
-            End SyncLock
+            SetIdle()
         End Sub
 #End Region
 
@@ -473,10 +475,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Catch ex As Exception
                 SafeLog(EventLogEntryType.Error, "Laser settling failed", ex.ToString, True, False)
             Finally
-                SyncLock m_Lock
-                    m_EngineState = enumEngineState.Idle
-                    m_InstrumentState = eInstrumentStatus.Idle
-                End SyncLock
+                SetIdle()
                 Interlocked.Exchange(m_AbortRequested, 0)
             End Try
         End Sub
@@ -595,10 +594,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Catch ex As Exception
                 SafeLog(EventLogEntryType.Error, "Heater set point search failed", ex.ToString, True, False)
             Finally
-                SyncLock m_Lock
-                    m_EngineState = enumEngineState.Idle
-                    m_InstrumentState = eInstrumentStatus.Idle
-                End SyncLock
+                SetIdle()
                 Interlocked.Exchange(m_AbortRequested, 0)
             End Try
         End Sub

@@ -136,18 +136,7 @@ Namespace Agilent.RALVITRA.Ag86038x.RemoteServices
         Private m_productId As String = ""
         Private m_instrumentServer As Global.Agilent.RALVITRA.Ag86038x.InstrumentServer.InstrumentServer
 
-        ' Latest notification data, kept for the client.
-        Private m_presetProgress As ODACommon.enumStatus
-        Private m_triggerProgress As ODACommon.enumStatus
-        Private m_triggerMode As ODACommon.enumAcquisitionMode
-        Private m_sweepProgress As ODACommon.enumStatus
-        Private m_sweepTestType As ODACommon.enumTestType
-        Private m_sweepMode As ODACommon.enumAcquisitionMode
-        Private m_lambdaZeroProgress As ODACommon.enumStatus
-        Private m_lambdaZeroTimeRemaining As Double
-        Private m_lambdaZeroProbability As ODACommon.enumTLSSettlingProbability
-        Private m_estimatedTestName As String = ""
-        Private m_estimatedTestSeconds As Double
+        ' Latest data-update values, kept for the client (these are not queued).
         Private m_dataIndexPort1 As Integer = -1
         Private m_dataIndexPort2 As Integer = -1
         Private m_dataLaserMode As ODACommon.enumLaserMode
@@ -156,8 +145,6 @@ Namespace Agilent.RALVITRA.Ag86038x.RemoteServices
         Private m_power2 As Double
         Private m_drift1 As Double
         Private m_drift2 As Double
-        Private m_statusMessage As String = ""
-        Private m_statusType As System.Diagnostics.EventLogEntryType = System.Diagnostics.EventLogEntryType.Information
 
         ''' <summary>The published object lives as long as the application publishes it (no lease expiry).</summary>
         Public Overrides Function InitializeLifetimeService() As Object
@@ -249,61 +236,6 @@ Namespace Agilent.RALVITRA.Ag86038x.RemoteServices
             End Get
         End Property
 
-        Public ReadOnly Property LastPresetProgress() As ODACommon.enumStatus
-            Get
-                Return m_presetProgress
-            End Get
-        End Property
-        Public ReadOnly Property LastTriggerProgress() As ODACommon.enumStatus
-            Get
-                Return m_triggerProgress
-            End Get
-        End Property
-        Public ReadOnly Property LastTriggerMode() As ODACommon.enumAcquisitionMode
-            Get
-                Return m_triggerMode
-            End Get
-        End Property
-        Public ReadOnly Property LastSweepProgress() As ODACommon.enumStatus
-            Get
-                Return m_sweepProgress
-            End Get
-        End Property
-        Public ReadOnly Property LastSweepTestType() As ODACommon.enumTestType
-            Get
-                Return m_sweepTestType
-            End Get
-        End Property
-        Public ReadOnly Property LastSweepMode() As ODACommon.enumAcquisitionMode
-            Get
-                Return m_sweepMode
-            End Get
-        End Property
-        Public ReadOnly Property LastLambdaZeroProgress() As ODACommon.enumStatus
-            Get
-                Return m_lambdaZeroProgress
-            End Get
-        End Property
-        Public ReadOnly Property LastLambdaZeroTimeRemaining() As Double
-            Get
-                Return m_lambdaZeroTimeRemaining
-            End Get
-        End Property
-        Public ReadOnly Property LastLambdaZeroProbability() As ODACommon.enumTLSSettlingProbability
-            Get
-                Return m_lambdaZeroProbability
-            End Get
-        End Property
-        Public ReadOnly Property LastEstimatedTestName() As String
-            Get
-                Return m_estimatedTestName
-            End Get
-        End Property
-        Public ReadOnly Property LastEstimatedTestSeconds() As Double
-            Get
-                Return m_estimatedTestSeconds
-            End Get
-        End Property
         ''' <summary>Point index of port 1 in the latest data update (-1 before any).</summary>
         Public ReadOnly Property LastDataIndexPort1() As Integer
             Get
@@ -333,16 +265,6 @@ Namespace Agilent.RALVITRA.Ag86038x.RemoteServices
                 End SyncLock
             End Get
         End Property
-        Public ReadOnly Property LastStatusMessage() As String
-            Get
-                Return m_statusMessage
-            End Get
-        End Property
-        Public ReadOnly Property LastStatusType() As System.Diagnostics.EventLogEntryType
-            Get
-                Return m_statusType
-            End Get
-        End Property
 #End Region
 
 #Region "Notifications from the application (kept for the client)"
@@ -363,46 +285,27 @@ Namespace Agilent.RALVITRA.Ag86038x.RemoteServices
         End Function
 
         Public Sub PresetProgressNotify(ByVal Status As ODACommon.enumStatus)
-            m_presetProgress = Status
             AddNotification("PresetProgress " & Status.ToString())
         End Sub
 
         Public Sub TriggerProgressNotify(ByVal eProgress As ODACommon.enumStatus, ByVal eTriggerMode As ODACommon.enumAcquisitionMode)
-            SyncLock m_lock
-                m_triggerProgress = eProgress
-                m_triggerMode = eTriggerMode
-            End SyncLock
             AddNotification("TriggerProgress " & eProgress.ToString() & " " & eTriggerMode.ToString())
         End Sub
 
         Public Sub SweepProgressNotify(ByVal Progress As ODACommon.enumStatus, ByVal eTestType As ODACommon.enumTestType, ByVal eTriggerMode As ODACommon.enumAcquisitionMode)
-            SyncLock m_lock
-                m_sweepProgress = Progress
-                m_sweepTestType = eTestType
-                m_sweepMode = eTriggerMode
-            End SyncLock
             AddNotification("SweepProgress " & Progress.ToString() & " " & eTestType.ToString() & " " & eTriggerMode.ToString())
         End Sub
 
         Public Sub LambdaZeroProgressNotify(ByVal eProgress As ODACommon.enumStatus)
-            m_lambdaZeroProgress = eProgress
             AddNotification("LambdaZeroProgress " & eProgress.ToString())
         End Sub
 
         Public Sub LambdaZeroProbabilityNotify(ByVal dTimeRemaining As Double, ByVal eProbability As ODACommon.enumTLSSettlingProbability)
-            SyncLock m_lock
-                m_lambdaZeroTimeRemaining = dTimeRemaining
-                m_lambdaZeroProbability = eProbability
-            End SyncLock
             AddNotification("LambdaZeroProbability " & dTimeRemaining.ToString(Globalization.CultureInfo.InvariantCulture) & " " & eProbability.ToString())
         End Sub
 
         Public Sub EstimatedTestTimeNotify(ByVal sTestName As String, ByVal dSeconds As Double)
-            SyncLock m_lock
-                m_estimatedTestName = If(sTestName, "")
-                m_estimatedTestSeconds = dSeconds
-            End SyncLock
-            AddNotification("EstimatedTestTime " & m_estimatedTestName & " " & dSeconds.ToString(Globalization.CultureInfo.InvariantCulture))
+            AddNotification("EstimatedTestTime " & sTestName & " " & dSeconds.ToString(Globalization.CultureInfo.InvariantCulture))
         End Sub
 
         ''' <summary>Point indexes of a data update. Kept as the latest values only (one call per point).</summary>
@@ -426,11 +329,7 @@ Namespace Agilent.RALVITRA.Ag86038x.RemoteServices
         End Sub
 
         Public Sub NewStatusNotify(ByVal sMessage As String, ByVal eType As System.Diagnostics.EventLogEntryType)
-            SyncLock m_lock
-                m_statusMessage = If(sMessage, "")
-                m_statusType = eType
-            End SyncLock
-            AddNotification("NewStatus " & eType.ToString() & " " & m_statusMessage)
+            AddNotification("NewStatus " & eType.ToString() & " " & sMessage)
         End Sub
 
         ''' <summary>The application confirms (True) or ends (False) the connection.</summary>

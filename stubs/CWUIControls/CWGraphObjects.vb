@@ -293,23 +293,27 @@ Namespace CWUIControlsLib
         End Sub
     End Class
 
-    Public Class CWAxes
+    ''' <summary>A graph's 1-based collection of parts (axes, plots, cursors, annotations); Add
+    ''' makes a new part. Where a designer kept parts in the control's state (OcxState, not
+    ''' held here), those are made on first use, so a part may be reached before the owner's
+    ''' Load adds its own.</summary>
+    Public MustInherit Class CWPartCollection(Of T)
         Inherits CWGraphPart
         Implements IEnumerable
-        Private ReadOnly m_Items As New List(Of CWAxis)
+        Protected ReadOnly m_Items As New List(Of T)
+        Private ReadOnly m_MadeOnFirstUse As Boolean
 
-        Friend Sub New(ByVal owner As Control)
+        Friend Sub New(ByVal owner As Control, ByVal madeOnFirstUse As Boolean)
             MyBase.New(owner)
-            m_Items.Add(New CWAxis(owner, True))
-            m_Items.Add(New CWAxis(owner, False))
+            m_MadeOnFirstUse = madeOnFirstUse
         End Sub
 
-        ''' <summary>The axis at Index (1-based); Y axes a designer kept in the control's state are
-        ''' made on first use, as the plots are.</summary>
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As CWAxis
+        Protected MustOverride Function NewPart() As T
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As T
             Get
-                While Index > m_Items.Count AndAlso Index > 0
-                    m_Items.Add(New CWAxis(Owner, False))
+                While m_MadeOnFirstUse AndAlso Index > m_Items.Count AndAlso Index > 0
+                    m_Items.Add(NewPart())
                 End While
                 Return m_Items(Index - 1)
             End Get
@@ -319,15 +323,36 @@ Namespace CWUIControlsLib
                 Return m_Items.Count
             End Get
         End Property
-        ''' <summary>Adds a Y axis.</summary>
-        Public Function Add() As CWAxis
-            Dim a As New CWAxis(Owner, False)
-            m_Items.Add(a)
+        Public Function Add() As T
+            Dim part As T = NewPart()
+            m_Items.Add(part)
             Changed()
-            Return a
+            Return part
+        End Function
+        Public Overridable Sub RemoveAll()
+            m_Items.Clear()
+            Changed()
+        End Sub
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return m_Items.GetEnumerator()
+        End Function
+    End Class
+
+    Public Class CWAxes
+        Inherits CWPartCollection(Of CWAxis)
+
+        Friend Sub New(ByVal owner As Control)
+            MyBase.New(owner, True)
+            m_Items.Add(New CWAxis(owner, True))
+            m_Items.Add(New CWAxis(owner, False))
+        End Sub
+
+        ''' <summary>A Y axis.</summary>
+        Protected Overrides Function NewPart() As CWAxis
+            Return New CWAxis(Owner, False)
         End Function
         ''' <summary>Removes every axis but the X axis and the first Y axis, which a graph always has.</summary>
-        Public Sub RemoveAll()
+        Public Overrides Sub RemoveAll()
             Dim g As AxCWUIControlsLib.AxCWGraph = TryCast(Owner, AxCWUIControlsLib.AxCWGraph)
             If m_Items.Count > 2 Then m_Items.RemoveRange(2, m_Items.Count - 2)
             If g IsNot Nothing Then
@@ -337,9 +362,6 @@ Namespace CWUIControlsLib
             End If
             Changed()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
-        End Function
     End Class
 
     Public Class CWPlot
@@ -504,49 +526,21 @@ Namespace CWUIControlsLib
     End Class
 
     Public Class CWPlots
-        Inherits CWGraphPart
-        Implements IEnumerable
-        Private ReadOnly m_Items As New List(Of CWPlot)
+        Inherits CWPartCollection(Of CWPlot)
         Private ReadOnly m_Axes As CWAxes
 
         Friend Sub New(ByVal owner As Control, ByVal axes As CWAxes)
-            MyBase.New(owner)
+            MyBase.New(owner, True)
             m_Axes = axes
-            m_Items.Add(New CWPlot(owner, axes.Item(2)))
+            m_Items.Add(NewPart())
         End Sub
 
-        ''' <summary>The plot at Index (1-based). The plots a designer kept in the control's state
-        ''' (OcxState, not held here) are made on first use, so a plot may be reached before the
-        ''' owner's Load adds its own.</summary>
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As CWPlot
-            Get
-                While Index > m_Items.Count AndAlso Index > 0
-                    m_Items.Add(New CWPlot(Owner, m_Axes.Item(2)))
-                End While
-                Return m_Items(Index - 1)
-            End Get
-        End Property
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-        ''' <summary>Adds a plot drawn against the first Y axis.</summary>
-        Public Function Add() As CWPlot
-            Dim p As New CWPlot(Owner, m_Axes.Item(2))
-            m_Items.Add(p)
-            Changed()
-            Return p
+        ''' <summary>A plot drawn against the first Y axis.</summary>
+        Protected Overrides Function NewPart() As CWPlot
+            Return New CWPlot(Owner, m_Axes.Item(2))
         End Function
-        Public Sub RemoveAll()
-            m_Items.Clear()
-            Changed()
-        End Sub
         Friend Function IndexOf(ByVal p As CWPlot) As Integer
             Return m_Items.IndexOf(p) + 1
-        End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
         End Function
     End Class
 
@@ -672,34 +666,13 @@ Namespace CWUIControlsLib
     End Class
 
     Public Class CWCursors
-        Inherits CWGraphPart
-        Implements IEnumerable
-        Private ReadOnly m_Items As New List(Of CWCursor)
+        Inherits CWPartCollection(Of CWCursor)
 
         Friend Sub New(ByVal owner As Control)
-            MyBase.New(owner)
+            MyBase.New(owner, False)
         End Sub
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As CWCursor
-            Get
-                Return m_Items(Index - 1)
-            End Get
-        End Property
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-        Public Function Add() As CWCursor
-            Dim c As New CWCursor(Owner)
-            m_Items.Add(c)
-            Changed()
-            Return c
-        End Function
-        Public Sub RemoveAll()
-            m_Items.Clear() : Changed()
-        End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
+        Protected Overrides Function NewPart() As CWCursor
+            Return New CWCursor(Owner)
         End Function
     End Class
 
@@ -1061,33 +1034,13 @@ Namespace CWUIControlsLib
     End Class
 
     Public Class CWAnnotations
-        Inherits CWGraphPart
-        Implements IEnumerable
-        Private ReadOnly m_Items As New List(Of CWAnnotation)
+        Inherits CWPartCollection(Of CWAnnotation)
+
         Friend Sub New(ByVal owner As Control)
-            MyBase.New(owner)
+            MyBase.New(owner, False)
         End Sub
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As CWAnnotation
-            Get
-                Return m_Items(Index - 1)
-            End Get
-        End Property
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-        Public Function Add() As CWAnnotation
-            Dim a As New CWAnnotation(Owner)
-            m_Items.Add(a)
-            Changed()
-            Return a
-        End Function
-        Public Sub RemoveAll()
-            m_Items.Clear() : Changed()
-        End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
+        Protected Overrides Function NewPart() As CWAnnotation
+            Return New CWAnnotation(Owner)
         End Function
     End Class
 

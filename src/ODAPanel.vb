@@ -53,6 +53,12 @@ Public Class ODAPanel
     End Sub
 
 #Region " Public Methods "
+    ' Mono offers an access key to every control of the form, shown or not; a hidden panel
+    ' takes none.
+    Protected Overrides Function ProcessMnemonic(ByVal charCode As Char) As Boolean
+        Return Me.Visible AndAlso MyBase.ProcessMnemonic(charCode)
+    End Function
+
     Public Overridable Sub SettingsLoad(Optional ByVal FocusOnDefaultItem As Boolean = True)
         ' Overrides should call this so the panel fills its parent and becomes visible.
         Me.Dock = DockStyle.Fill

@@ -209,7 +209,7 @@ Partial Public Class formMain
         Me.UcFileExport1.EnvironmentalFormat = False
         Me.UcFileExport1.Location = New System.Drawing.Point(376, 88)
         Me.UcFileExport1.Name = "UcFileExport1"
-        Me.UcFileExport1.Size = New System.Drawing.Size(336, 32)
+        Me.UcFileExport1.Size = New System.Drawing.Size(532, 388)
         Me.UcFileExport1.TabIndex = 32
         Me.UcFileExport1.Title = "Export Results or Screen Capture"
         '
@@ -218,7 +218,7 @@ Partial Public Class formMain
         Me.UcStatusLog1.CurrentControl = Nothing
         Me.UcStatusLog1.Location = New System.Drawing.Point(376, 128)
         Me.UcStatusLog1.Name = "UcStatusLog1"
-        Me.UcStatusLog1.Size = New System.Drawing.Size(336, 32)
+        Me.UcStatusLog1.Size = New System.Drawing.Size(488, 352)
         Me.UcStatusLog1.TabIndex = 31
         Me.UcStatusLog1.Title = "Status Log"
         '
@@ -254,7 +254,7 @@ Partial Public Class formMain
         Me.UcFileSave1.CurrentControl = Nothing
         Me.UcFileSave1.Location = New System.Drawing.Point(376, 8)
         Me.UcFileSave1.Name = "UcFileSave1"
-        Me.UcFileSave1.Size = New System.Drawing.Size(336, 32)
+        Me.UcFileSave1.Size = New System.Drawing.Size(532, 388)
         Me.UcFileSave1.TabIndex = 27
         Me.UcFileSave1.Title = "Save State File"
         '
@@ -263,7 +263,7 @@ Partial Public Class formMain
         Me.UcFileOpen1.CurrentControl = Nothing
         Me.UcFileOpen1.Location = New System.Drawing.Point(376, 48)
         Me.UcFileOpen1.Name = "UcFileOpen1"
-        Me.UcFileOpen1.Size = New System.Drawing.Size(336, 32)
+        Me.UcFileOpen1.Size = New System.Drawing.Size(532, 384)
         Me.UcFileOpen1.TabIndex = 26
         Me.UcFileOpen1.Title = "Recall State File"
         '

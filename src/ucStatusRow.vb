@@ -86,9 +86,10 @@ Public Class ucStatusRow
             Me.lvwStatus.Size = New Size(nWidth - Me.pnlIconsRight.Size.Width - 3, 23)
             Me.lvwStatus.Columns.Item(0).Width = Me.lvwStatus.Size.Width - 27
             ' Toggling Scrollable off and on makes the list view refresh its scroll bars for the
-            ' new size.
+            ' new size. Mono adds a horizontal bar to the vertical one of a list without header,
+            ' which leaves no room for the row, so there the list does not scroll.
             Me.lvwStatus.Scrollable = False
-            Me.lvwStatus.Scrollable = True
+            Me.lvwStatus.Scrollable = Type.GetType("Mono.Runtime") Is Nothing
         Catch ex As Exception
 
         End Try

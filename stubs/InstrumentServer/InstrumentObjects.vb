@@ -43,7 +43,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
             End Get
         End Property
 
-        ''' <summary>Step of one knob (RPG) click.</summary>
+        ''' <summary>Knob (RPG) coarse multiplier: a coarse click moves this many button steps.</summary>
         Public ReadOnly Property StepRPG() As Double
             Get
                 Return m_StepRPG
@@ -154,14 +154,14 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         Public Const WavelengthStartDefault As Double = 1520.0
         Public Const WavelengthStopDefault As Double = 1570.0
         Public Const WavelengthStepButton As Double = 1.0
-        Public Const WavelengthStepRPG As Double = 0.1
+        Public Const WavelengthStepRPG As Double = 10
 
         ''' <summary>Stepped-mode wavelength increment, nm.</summary>
         Public Const IncrementMin As Double = 0.001
         Public Const IncrementMax As Double = 65.0
         Public Const IncrementDefault As Double = 0.1
         Public Const IncrementStepButton As Double = 0.001
-        Public Const IncrementStepRPG As Double = 0.001
+        Public Const IncrementStepRPG As Double = 10
 
         ''' <summary>Smallest span the x-axis may have, nm, when no increment is known.</summary>
         Public Const MinimumSpan As Double = 0.002
@@ -662,7 +662,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentObjects
         Private m_Detected As Boolean
         Private m_Enabled As Boolean = True
 
-        ''' <summary>Set by the instrument when it finds a wavelength meter (none in the simulation).</summary>
+        ''' <summary>Set by the instrument when it finds a wavelength meter (at start-up and Preset).</summary>
         Public Property Detected() As Boolean
             Get
                 Return m_Detected

@@ -331,7 +331,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                 RaiseEvent TriggerProgress(enumStatus.InProgress, enumAcquisitionMode.Measure)
                 Do
                     If m_LambdaZeroPending Then RunLambdaZero(enumEngineState.Measuring, enumAcquisitionMode.Measure)
-                    If AbortRequested Then Exit Do
+                    If AbortRequested OrElse Not RunWavelengthMeter(enumAcquisitionMode.Measure) Then Exit Do
                     If Length.Measured Then
                         If Not RunLength(Length, enumAcquisitionMode.Measure) Then Exit Do
                     End If
@@ -460,6 +460,29 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         End Function
 #End Region
 
+#Region "Wavelength meter"
+        ''' <summary>Environment variable that attaches a simulated wavelength meter (any value).</summary>
+        Public Const WavelengthMeterVariable As String = "ODA_WAVELENGTH_METER"
+
+        ''' <summary>
+        ''' Looks for the wavelength meter on GPIB address 10, as start-up and Preset do: the
+        ''' simulated meter answers when the environment variable is set.
+        ''' </summary>
+        Private Sub DetectWavelengthMeter()
+            m_MeasState.MeasurementObj.Settings.MWMParams.Detected = Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable(WavelengthMeterVariable))
+        End Sub
+
+        ''' <summary>The meter's wavelength correction, when it is detected and enabled; False when aborted.</summary>
+        Private Function RunWavelengthMeter(ByVal Mode As enumAcquisitionMode) As Boolean
+            Dim mwm As ODAMWMParams = m_MeasState.MeasurementObj.Settings.MWMParams
+            If Not (mwm.Detected AndAlso mwm.Enabled) Then Return True
+            RaiseEvent SweepProgress(enumStatus.InProgress, enumTestType.WavelenMeter, Mode)
+            If Not PauseFor(300) Then Return False
+            RaiseEvent SweepProgress(enumStatus.Complete, enumTestType.WavelenMeter, Mode)
+            Return True
+        End Function
+#End Region
+
 #Region "Length"
         Private Sub LengthWorker(ByVal Length As LengthPlan)
             Dim completed As Boolean = False
@@ -519,6 +542,10 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                     RaiseEvent SweepProgress(enumStatus.InProgress, enumTestType.OMOS, enumAcquisitionMode.Normalize)
                     If Not PauseFor(500) Then Exit Try
                     RaiseEvent SweepProgress(enumStatus.Complete, enumTestType.OMOS, enumAcquisitionMode.Normalize)
+                End If
+                ' The meter's step lies between OMOS and LambdaZero, as the display numbers them.
+                If Not RunWavelengthMeter(enumAcquisitionMode.Normalize) Then Exit Try
+                If PDA Then
                     RaiseEvent SweepProgress(enumStatus.InProgress, enumTestType.LambdaZero, enumAcquisitionMode.Normalize)
                     If Not PauseFor(500) Then Exit Try
                     RaiseEvent SweepProgress(enumStatus.Complete, enumTestType.LambdaZero, enumAcquisitionMode.Normalize)

@@ -109,6 +109,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                     Thread.Sleep(80)
                 Next
                 m_LastLambdaZero = DateTime.Now
+                DetectWavelengthMeter()
                 FinishInitialization(Not AbortRequested)
             Catch ex As ThreadAbortException
             Catch ex As Exception
@@ -266,6 +267,8 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
         Friend Sub ReplaceStates(ByVal Meas As MeasurementState, ByVal Norm As ODANormState)
             SyncLock m_Lock
+                ' A recalled state keeps the meter that is attached now.
+                If Meas IsNot Nothing Then Meas.MeasurementObj.Settings.MWMParams.Detected = m_MeasState.MeasurementObj.Settings.MWMParams.Detected
                 If Meas IsNot Nothing Then m_MeasState = Meas
                 If Norm IsNot Nothing Then m_NormState = Norm
             End SyncLock
@@ -408,6 +411,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Try
                 RaiseEvent InitializationProgress(enumStatus.InProgress)
                 Dim ok As Boolean = PauseFor(800)
+                DetectWavelengthMeter()
                 FinishInitialization(ok)
             Catch ex As ThreadAbortException
             Catch ex As Exception

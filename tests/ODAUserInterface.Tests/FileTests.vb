@@ -184,6 +184,40 @@ Public Class FileTests
         Assert.Contains("Please wait. Exporting", File.ReadAllText(Path.Combine(m_Dir, "exp.log")))
     End Sub
 
+    ' Under Mono a hidden panel's access key (Smooth's &Enable) took Alt+E and ended the program.
+    <Fact>
+    Public Sub AltEOnExportPanelExports()
+        EnsureMeasured()
+        Dim p As ucFileExport = MainForm.UcFileExport1
+        OpenIn(KeyCodes.FPKEY.FILE_EXPORT, p.DirListBox1, p.FileListBox1)
+        ProgramFixture.OnUI(Sub()
+                                p.cmbFileType.SelectedIndex = 0
+                                p.txtFileName.Text = "alte"
+                                p.txtFileName.Focus()
+                                GetType(Form).GetMethod("ProcessMnemonic", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MainForm, New Object() {"e"c})
+                            End Sub)
+        ProgramFixture.WaitFor(Function() File.Exists(Path.Combine(m_Dir, "alte.csv")), 10)
+    End Sub
+
+    ' Save, Recall, Export and the status log open as full panels: no sibling may cover their buttons.
+    <Fact>
+    Public Sub FullPanelButtonsLieInsideThePanelUncovered()
+        For Each key As KeyCodes.FPKEY In {KeyCodes.FPKEY.FILE_SAVE, KeyCodes.FPKEY.FILE_RECALL, KeyCodes.FPKEY.FILE_EXPORT, KeyCodes.FPKEY.SYS_STATUSLOG}
+            ProgramFixture.Press(key)
+            ProgramFixture.OnUI(Sub()
+                                    Dim panel As ODAPanel = UIManager.GetPanelHandleFromPanelName(UIManager.CurrentPanel)
+                                    For Each b As Control In panel.Controls
+                                        If Not TypeOf b Is Button Then Continue For
+                                        Assert.True(panel.ClientRectangle.Contains(b.Bounds), b.Name)
+                                        For Each c As Control In panel.Controls
+                                            Assert.False(c IsNot b AndAlso c.Visible AndAlso c.Bounds.IntersectsWith(b.Bounds), c.Name & " covers " & b.Name)
+                                        Next
+                                    Next
+                                End Sub)
+            ProgramFixture.OnUI(Sub() UIManager.CurrentPanel = DisplayUI.PanelName.noPanel)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ExportRefusesEmptyAndNetworkNames()
         Dim p As ucFileExport = MainForm.UcFileExport1

@@ -139,7 +139,16 @@ Public Class RemoteTests
             Assert.True(ProgramFixture.OnUI(Function() CDbl(MainForm.UcXScale1.AxNumStart.Value)) > start)
             FrontPanel(WM_TS_FPRPG, -1, 0)
             Assert.Equal(start, ProgramFixture.OnUI(Function() CDbl(MainForm.UcXScale1.AxNumStart.Value)), 6)
+            ' Coarse mode: each click moves the range's StepRPG times the fine step.
+            FrontPanelKey(KeyCodes.FPKEY.NUM_FINE_COARSE)
+            Assert.True(ODADisp.RPGCoarseMode)
+            FrontPanel(WM_TS_FPRPG, 1, 0)
+            FrontPanel(WM_TS_FPRPG, 1, 0)
+            Dim fine As Double = ProgramFixture.OnUI(Function() CDbl(MainForm.UcXScale1.AxNumStart.IncDecValue))
+            Assert.Equal(start + 2 * 10 * fine, ProgramFixture.OnUI(Function() CDbl(MainForm.UcXScale1.AxNumStart.Value)), 6)
         Finally
+            ODADisp.RPGCoarseMode = False
+            ProgramFixture.OnUI(Sub() MainForm.UcXScale1.AxNumStart.Value = start)
             FrontPanelKey(KeyCodes.FPKEY.NAV_CLOSE)
             ProgramFixture.WaitFor(Function() UIManager.CurrentPanel = DisplayUI.PanelName.noPanel, 5)
         End Try

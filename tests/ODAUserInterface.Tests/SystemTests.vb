@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 Imports ServerClass = Agilent.RALVITRA.Ag86038x.InstrumentServer.InstrumentServer
 Imports Agilent.RALVITRA.Ag86038x.InstrumentObjects
@@ -102,14 +103,16 @@ Public Class SystemTests
                                                    MainForm.ToolBar1.Visible AndAlso Row.Enabled))
     End Sub
 
-    ' J15
+    ' J15: the stand-in finds its meter at Preset when ODA_WAVELENGTH_METER is set; a
+    ' measurement then runs the meter's step.
     <Fact>
     Public Sub WavelengthMeterPanelShowsWhetherTheMeterIsDetected()
-        Dim mwm = InstServer.MeasState.MeasurementObj.Settings.MWMParams
-        Dim wasDetected As Boolean = mwm.Detected
         Try
-            For Each detected As Boolean In {False, True}
-                mwm.Detected = detected
+            For Each detected As Boolean In {True, False}
+                Environment.SetEnvironmentVariable("ODA_WAVELENGTH_METER", If(detected, "1", Nothing))
+                Dim display As ODADisplay = ODADisp
+                ProgramFixture.Press(KeyCodes.FPKEY.SYS_PRESET)
+                ProgramFixture.WaitFor(Function() ODADisp IsNot display AndAlso ProgramFixture.IsIdle(), 20)
                 ProgramFixture.Press(KeyCodes.FPKEY.SYS_WAVEMETER)
                 Assert.Equal(DisplayUI.PanelName.utilWavemeter, UIManager.CurrentPanel)
                 Dim shown = ProgramFixture.OnUI(Function() Tuple.Create(MainForm.UcWavelengthMeter1.txtDetected.Text, MainForm.UcWavelengthMeter1.lblPreset.Visible))
@@ -117,9 +120,15 @@ Public Class SystemTests
                 Assert.Equal(Not detected, shown.Item2)
                 ProgramFixture.OnUI(Sub() MainForm.UcWavelengthMeter1.btnOK.PerformClick())
                 Assert.Equal(DisplayUI.PanelName.noPanel, UIManager.CurrentPanel)
+
+                Dim since As Integer = InstServer.StatusLogEntries.Length
+                Dim measured As DateTime = InstServer.MeasState.MeasurementObj.Results.Time
+                ProgramFixture.Press(KeyCodes.FPKEY.ACTION_MEASURE)
+                ProgramFixture.WaitFor(Function() InstServer.MeasState.MeasurementObj.Results.Time <> measured AndAlso ProgramFixture.IsIdle(), 30)
+                Assert.Equal(detected, InstServer.StatusLogEntries.Skip(since).Any(Function(e) e.Summary = "Performing Wavelength Correction"))
             Next
         Finally
-            mwm.Detected = wasDetected
+            Environment.SetEnvironmentVariable("ODA_WAVELENGTH_METER", Nothing)
         End Try
     End Sub
 
@@ -177,6 +186,18 @@ Public Class SystemTests
         ProgramFixture.WaitFor(Function() NewestRowText() = "systest plain", 10)
         Assert.False(ProgramFixture.OnUI(Function() Row.TimerBlinkRate.Enabled))
         Assert.Equal("systest attention 2", ProgramFixture.OnUI(Function() Row.lvwStatus.Items(1).Text))
+    End Sub
+
+    ' Under Mono the list's scroll bars left its item area 3 px high: the newest message was out of sight.
+    <Fact>
+    Public Sub StatusRowShowsItsNewestMessageInsideTheRow()
+        InstServer.LogStatus(EventLogEntryType.Information, "systest first", "", False, False)
+        InstServer.LogStatus(EventLogEntryType.Information, "systest second", "", False, False)
+        ProgramFixture.WaitFor(Function() NewestRowText() = "systest second", 10)
+        ' Mono's list view draws its items on an inner control beside its scroll bars.
+        Dim area As Rectangle = ProgramFixture.OnUI(Function() CType(GetType(ListView).GetField("item_control", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Row.lvwStatus), Control).Bounds)
+        Dim item As Rectangle = ProgramFixture.OnUI(Function() Row.lvwStatus.Items(0).Bounds)
+        Assert.True(area.Contains(item), area.ToString() & " " & item.ToString())
     End Sub
 
     ' J16: the status row's context menus

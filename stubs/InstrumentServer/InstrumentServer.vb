@@ -109,7 +109,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
                     Thread.Sleep(80)
                 Next
                 m_LastLambdaZero = DateTime.Now
-                DetectWavelengthMeter()
                 FinishInitialization(Not AbortRequested)
             Catch ex As ThreadAbortException
             Catch ex As Exception
@@ -119,6 +118,7 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
         End Sub
 
         Private Sub FinishInitialization(ByVal Completed As Boolean)
+            DetectWavelengthMeter()
             SyncLock m_Lock
                 m_EngineState = enumEngineState.Idle
                 m_InstrumentState = eInstrumentStatus.Idle
@@ -267,9 +267,11 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
 
         Friend Sub ReplaceStates(ByVal Meas As MeasurementState, ByVal Norm As ODANormState)
             SyncLock m_Lock
-                ' A recalled state keeps the meter that is attached now.
-                If Meas IsNot Nothing Then Meas.MeasurementObj.Settings.MWMParams.Detected = m_MeasState.MeasurementObj.Settings.MWMParams.Detected
-                If Meas IsNot Nothing Then m_MeasState = Meas
+                If Meas IsNot Nothing Then
+                    ' A recalled state keeps the meter that is attached now.
+                    Meas.MeasurementObj.Settings.MWMParams.Detected = m_MeasState.MeasurementObj.Settings.MWMParams.Detected
+                    m_MeasState = Meas
+                End If
                 If Norm IsNot Nothing Then m_NormState = Norm
             End SyncLock
         End Sub
@@ -411,7 +413,6 @@ Namespace Agilent.RALVITRA.Ag86038x.InstrumentServer
             Try
                 RaiseEvent InitializationProgress(enumStatus.InProgress)
                 Dim ok As Boolean = PauseFor(800)
-                DetectWavelengthMeter()
                 FinishInitialization(ok)
             Catch ex As ThreadAbortException
             Catch ex As Exception

@@ -29,9 +29,8 @@ Public Class DisplayTests
     ''' <summary>Runs a sweep (Measure key) and waits for it to be drawn.</summary>
     Private Shared Sub Measure()
         ProgramFixture.WaitFor(AddressOf ProgramFixture.IsIdle, 30)
-        Dim before As DateTime = Res.Time
-        ProgramFixture.Press(KeyCodes.FPKEY.ACTION_MEASURE)
-        ProgramFixture.WaitFor(Function() Res.Time <> before AndAlso ProgramFixture.IsIdle() AndAlso HasData(Res.Port1.GD.RawData), 30)
+        ProgramFixture.Measure()
+        ProgramFixture.WaitFor(Function() HasData(Res.Port1.GD.RawData), 30)
     End Sub
 
     Private Shared Sub EnsureMeasured()

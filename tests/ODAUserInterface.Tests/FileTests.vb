@@ -36,9 +36,7 @@ Public Class FileTests
 
     Private Shared Sub EnsureMeasured()
         If Res.Port1.GD.RawData IsNot Nothing AndAlso Res.Port1.GD.RawData.Length > 1 AndAlso Not Double.IsNaN(Res.Port1.GD.RawData(0)) Then Exit Sub
-        Dim before As DateTime = Res.Time
-        ProgramFixture.Press(KeyCodes.FPKEY.ACTION_MEASURE)
-        ProgramFixture.WaitFor(Function() Res.Time <> before AndAlso ProgramFixture.IsIdle(), 30)
+        ProgramFixture.Measure()
     End Sub
 
     Private Shared Function LogHas(ByVal text As String, ByVal since As Integer) As Boolean

@@ -52,6 +52,13 @@ Public Class ProgramFixture
         MainForm.Invoke(work)
     End Sub
 
+    ''' <summary>Presses Measure and waits for the new results and the idle display.</summary>
+    Public Shared Sub Measure()
+        Dim before As DateTime = InstServer.MeasState.MeasurementObj.Results.Time
+        Press(KeyCodes.FPKEY.ACTION_MEASURE)
+        WaitFor(Function() InstServer.MeasState.MeasurementObj.Results.Time <> before AndAlso IsIdle(), 30)
+    End Sub
+
     ''' <summary>Presses a front-panel key (KeyCodes.vb) as the menus do, on the UI thread.</summary>
     Public Shared Sub Press(ByVal keycode As Integer)
         OnUI(Sub() UIManager.AnnounceButtonPress(keycode))

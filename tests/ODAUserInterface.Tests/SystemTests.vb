@@ -49,6 +49,13 @@ Public Class SystemTests
                End Sub
     End Function
 
+    ''' <summary>Presses Preset and waits for the recalled preset state (a new display) and idle.</summary>
+    Private Shared Sub PresetAndWait()
+        Dim display As ODADisplay = ODADisp
+        ProgramFixture.Press(KeyCodes.FPKEY.SYS_PRESET)
+        ProgramFixture.WaitFor(Function() ODADisp IsNot display AndAlso ProgramFixture.IsIdle(), 20)
+    End Sub
+
     ' J12
     <Fact>
     Public Sub LaserOnOffFromMenuAndStatusIconMoveIconAndChecks()
@@ -68,20 +75,18 @@ Public Class SystemTests
     Public Sub PresetRecallsPresetFileAndPresetDisplayRestoresDisplayDefaults()
         Dim layout As eLayoutMode = ODADisp.GraphLayout
         Dim xAxis = InstServer.MeasState.MeasurementObj.Settings.XAxisParams
-        Dim before As ODADisplay = ODADisp
         ProgramFixture.OnUI(Sub()
                                 xAxis.XAxisStart = xAxis.ValidXAxisStartStop.DefaultValue + 10
                                 ODADisp(0)(0).ReferenceLevel = 3
                             End Sub)
 
-        ProgramFixture.Press(KeyCodes.FPKEY.SYS_PRESET)
-        ProgramFixture.WaitFor(Function() ODADisp IsNot before AndAlso ProgramFixture.IsIdle(), 20)
+        PresetAndWait()
         Assert.Equal(xAxis.ValidXAxisStartStop.DefaultValue, InstServer.MeasState.MeasurementObj.Settings.XAxisParams.XAxisStart)
         Assert.Equal(0.0, ODADisp(0)(0).ReferenceLevel)
 
         Dim sens = InstServer.MeasState.MeasurementObj.Settings.Sensitivity
         sens.GDOffsetMode = ODASensitivity.eGDOffsetMode.NoOffset
-        before = ODADisp
+        Dim before As ODADisplay = ODADisp
         ProgramFixture.OnUI(Sub() MainForm.itmPresetDisplay.PerformClick())
         Assert.NotSame(before, ODADisp)
         Assert.Equal(eLayoutMode.Half, ODADisp.GraphLayout)
@@ -110,9 +115,7 @@ Public Class SystemTests
         Try
             For Each detected As Boolean In {True, False}
                 Environment.SetEnvironmentVariable("ODA_WAVELENGTH_METER", If(detected, "1", Nothing))
-                Dim display As ODADisplay = ODADisp
-                ProgramFixture.Press(KeyCodes.FPKEY.SYS_PRESET)
-                ProgramFixture.WaitFor(Function() ODADisp IsNot display AndAlso ProgramFixture.IsIdle(), 20)
+                PresetAndWait()
                 ProgramFixture.Press(KeyCodes.FPKEY.SYS_WAVEMETER)
                 Assert.Equal(DisplayUI.PanelName.utilWavemeter, UIManager.CurrentPanel)
                 Dim shown = ProgramFixture.OnUI(Function() Tuple.Create(MainForm.UcWavelengthMeter1.txtDetected.Text, MainForm.UcWavelengthMeter1.lblPreset.Visible))
@@ -122,9 +125,7 @@ Public Class SystemTests
                 Assert.Equal(DisplayUI.PanelName.noPanel, UIManager.CurrentPanel)
 
                 Dim since As Integer = InstServer.StatusLogEntries.Length
-                Dim measured As DateTime = InstServer.MeasState.MeasurementObj.Results.Time
-                ProgramFixture.Press(KeyCodes.FPKEY.ACTION_MEASURE)
-                ProgramFixture.WaitFor(Function() InstServer.MeasState.MeasurementObj.Results.Time <> measured AndAlso ProgramFixture.IsIdle(), 30)
+                ProgramFixture.Measure()
                 Assert.Equal(detected, InstServer.StatusLogEntries.Skip(since).Any(Function(e) e.Summary = "Performing Wavelength Correction"))
             Next
         Finally

@@ -109,6 +109,22 @@ Public Class DisplayTests
     End Sub
 
     <Fact>
+    Public Sub XScaleFieldsAndUnitsLieInsideTheWindow()
+        Open(0, KeyCodes.FPKEY.DISP_X)
+        Try
+            ProgramFixture.OnUI(Sub()
+                                    Dim p As ucXScale = MainForm.UcXScale1
+                                    For Each c As Control In New Control() {p.AxNumStart, p.axNumStop, p.axNumCenter, p.axNumSpan, p.Label5, p.Label6, p.Label7, p.Label8}
+                                        Dim r As Rectangle = MainForm.RectangleToClient(c.Parent.RectangleToScreen(c.Bounds))
+                                        Assert.True(MainForm.ClientRectangle.Contains(r), c.Name & " at " & r.ToString())
+                                    Next
+                                End Sub)
+        Finally
+            ClosePanel()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub J28_YScaleSetsReferenceScalePositionAndFullRange()
         EnsureMeasured()
         Open(0, KeyCodes.FPKEY.DISP_Y)

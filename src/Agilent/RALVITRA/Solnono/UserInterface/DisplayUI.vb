@@ -230,8 +230,8 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
 #Region " Current Panel"
         ''' <summary>
         ''' m_CurrentPanel is set only after LoadPanel returns. LoadPanel therefore still sees the
-        ''' previous panel in it, and if LoadPanel throws, the old value is kept and the error is
-        ''' logged as a warning.
+        ''' previous panel in it, and if LoadPanel throws, the new value is not stored and the
+        ''' error is logged as a warning.
         ''' </summary>
         Public Property CurrentPanel() As PanelName
             Get
@@ -363,8 +363,8 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
         ''' <summary>
         ''' Order matters here. The previous panel is committed through CleanUp, the layout is
         ''' switched for the new panel type, the area is resized, and settings are loaded last. A
-        ''' failure while loading settings hides the panel and redraws the graphs instead of
-        ''' throwing.
+        ''' failure while loading settings hides the panel, closes the panel area and then
+        ''' throws.
         ''' </summary>
         Private Sub LoadPanel(ByVal pnlToOpen As PanelName) ' Handles while opening panel and making sure graphs resize
 
@@ -449,8 +449,8 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
             '===================================================
 
             If pnlToOpen <> PanelName.noPanel Then
-                ' On failure the panel is hidden and logged, and the method returns before the
-                ' layout restore and the toolbar restore run.
+                ' On failure the panel is hidden and logged, the panel area is closed again, and
+                ' the error is rethrown.
                 Try
                     'Load all settings in info area
                     m_CurrentPanelHandle.SettingsLoad(True)
@@ -464,10 +464,14 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
                     Catch
                     End Try
                     Try
+                        LoadPanel(PanelName.noPanel)
+                    Catch
+                    End Try
+                    Try
                         ResizeGraphs()
                     Catch
                     End Try
-                    Exit Sub
+                    Throw New ApplicationException("Failed to load settings for panel (" & pnlToOpen.ToString & ")", ex)
 
 
                 End Try
@@ -818,6 +822,7 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
                 ' Closing first keeps the graph width correct when another side panel is open, as
                 ' in FPSidePanelHandleKeyPress.
                 UIManager.CurrentPanel = PanelName.noPanel
+                LayoutPriorToSidePanel = ODADisp.GraphLayout
                 UIManager.CurrentPanel = PanelName.setupLength
             End If
 
@@ -1501,7 +1506,7 @@ Namespace Global.Agilent.RALVITRA.Ag86038x.UserInterface
             ' A trace navigation button was pressed; select the new trace
 
             Dim CurrentTrace As Integer = ODADisp.CurrentTrace
-            Dim NewTrace As Integer
+            Dim NewTrace As Integer = CurrentTrace
 
             Select Case ODADisp.GraphLayout
                 ' Only one graph is visible here, so Left and Right both toggle between traces A

@@ -33,6 +33,16 @@ Public Class CalculatorKeyboard
 
     End Sub
 
+    'Component overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     'Required by the Component Designer
     Private components As System.ComponentModel.Container
 
@@ -40,7 +50,9 @@ Public Class CalculatorKeyboard
     'It can be modified using the Component Designer.  Do not modify it
     'using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
         Me.Timer1 = New System.Timers.Timer
+        Me.components.Add(Me.Timer1)
         CType(Me.Timer1, System.ComponentModel.ISupportInitialize).BeginInit()
         '
         'Timer1
@@ -70,6 +82,7 @@ Public Class CalculatorKeyboard
     Dim AlphaKeyCycle As Boolean
     Dim AlphaKeyState As Integer
     Dim AlphaLastButton As Integer
+    Dim TimerRestarted As Date
 
     Friend WithEvents Timer1 As System.Timers.Timer
 
@@ -89,6 +102,7 @@ Public Class CalculatorKeyboard
             Me.Timer1.Interval = 1000
             Timer1.Enabled = False
             Timer1.Enabled = True
+            TimerRestarted = Now
 
             ' A different button commits the pending character by moving the cursor past it
             ' and starting its own cycle at state 0.
@@ -217,6 +231,12 @@ Public Class CalculatorKeyboard
     ''' is pending.
     ''' </summary>
     Private Sub Timer1_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Timer1.Elapsed
+        If Not m_Text Is Nothing AndAlso m_Text.InvokeRequired Then
+            ' A tick from before the last restart reaches the UI thread late and must not commit
+            ' the character of the press that restarted the timer.
+            m_Text.BeginInvoke(New MethodInvoker(Sub() If e.SignalTime >= TimerRestarted Then CommitPendingCharacter()))
+            Return
+        End If
         CommitPendingCharacter()
     End Sub
 

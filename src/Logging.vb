@@ -68,6 +68,7 @@ Module Logging
             sw = Nothing
             ' This removes every Debug listener, not only the one added above.
             Debug.Listeners.Clear()
+            LogToFile = True
         Catch e As Exception
         Finally
         End Try

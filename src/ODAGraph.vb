@@ -398,7 +398,7 @@ Public Class ODAGraph
                 RoundDeltaDivSize = Math.Ceiling(RoundDeltaDivSize)
             Case ODADisplay.eSnapMode.Fine
                 RoundDeltaDivSize = Math.Ceiling(RoundDeltaDivSize)
-                If Math.IEEERemainder(RoundDeltaDivSize, 2) = 1 Then
+                If Math.Abs(Math.IEEERemainder(RoundDeltaDivSize, 2)) = 1 Then
                     RoundDeltaDivSize = RoundDeltaDivSize + 1
                 End If
             Case ODADisplay.eSnapMode.ThreePerDecade

@@ -319,7 +319,7 @@ Public Class RemoteServer
             MainForm.BeginInvoke(New InstrumentObjects.ODARemoting.RecallDelegate(AddressOf Recall), params)
         Catch ex As Exception
             m_remoteControlObj.BlockUntilUIDone = False
-            Throw New ApplicationException("State Recall Failed. File (" + filename + ") does not exist on the ODA.")
+            Throw New ApplicationException(ex.Message, ex)
             'should be handled in the remote client 
         End Try
     End Sub
@@ -350,7 +350,7 @@ Public Class RemoteServer
             MainForm.BeginInvoke(New InstrumentObjects.ODARemoting.SaveDelegate(AddressOf Save), params)
         Catch ex As Exception
             m_remoteControlObj.BlockUntilUIDone = False
-            Throw New ApplicationException("State Save Failed. Directory (" + filename + ") does not exist on the ODA.")
+            Throw New ApplicationException(ex.Message, ex)
         End Try
     End Sub
 
@@ -541,7 +541,7 @@ Public Class RemoteServer
             MainForm.BeginInvoke(New InstrumentObjects.ODARemoting.FileExportDelegate(AddressOf FileExportCSV), params)
         Catch ex As Exception
             m_remoteControlObj.BlockUntilUIDone = False
-            Throw New ApplicationException("State Save Failed. Directory (" + filename + ") does not exist on the ODA.")
+            Throw New ApplicationException(ex.Message, ex)
         End Try
     End Sub
 
@@ -634,7 +634,8 @@ Public Class RemoteServer
     End Function
 
     Private Function GetDirOnly(ByVal filename As String) As String
-        Dim index As Integer = filename.LastIndexOf("\")
+        Dim index As Integer = filename.LastIndexOfAny(New Char() {"\"c, "/"c})
+        If index < 0 Then Return "."
         Dim dir As String = filename.Remove(index, filename.Length - index)
         Return dir
     End Function

@@ -36,15 +36,18 @@ Public Class ScreenCapture
     '******************************************************************************************
     Public Sub SaveImageToFile(ByVal filename As String, ByVal imgType As System.Drawing.Imaging.ImageFormat)
         Dim newFilename As String
+        Dim g As Graphics = Nothing
+        Dim img As Image = Nothing
+        Dim g2 As Graphics = Nothing
         Try
             ' Refresh the image
             MainForm.Refresh()
-            Dim g As Graphics = MainForm.CreateGraphics()
+            g = MainForm.CreateGraphics()
             Dim srcSize As Size = MainForm.Size
             ' The bitmap matches the client area and takes its resolution from the form's
             ' Graphics.
-            Dim img As Image = New Bitmap(MainForm.ClientRectangle.Width, MainForm.ClientRectangle.Height, g)
-            Dim g2 As Graphics = Graphics.FromImage(img)
+            img = New Bitmap(MainForm.ClientRectangle.Width, MainForm.ClientRectangle.Height, g)
+            g2 = Graphics.FromImage(img)
             ' Both device contexts stay locked until ReleaseHdc, so every path below must release
             ' them.
             Dim srcDeviceContext As IntPtr = g.GetHdc()
@@ -86,7 +89,7 @@ Public Class ScreenCapture
             MainForm.Cursor = Cursors.WaitCursor
             img.Save(ms, imgType)
             If ODASystem.CheckForFreeSpace(newFilename, ms.Length) Then
-                Dim fs As New System.IO.FileStream(newFilename, IO.FileMode.OpenOrCreate)
+                Dim fs As New System.IO.FileStream(newFilename, IO.FileMode.Create)
                 ms.Flush()
                 ms.WriteTo(fs)
                 fs.Flush()
@@ -105,6 +108,9 @@ Public Class ScreenCapture
         Finally
             ' Finally also runs after the early Exit Sub, so the cursor is always restored.
             MainForm.Cursor = Cursors.Arrow
+            If Not g2 Is Nothing Then g2.Dispose()
+            If Not img Is Nothing Then img.Dispose()
+            If Not g Is Nothing Then g.Dispose()
         End Try
     End Sub
 

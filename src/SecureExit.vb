@@ -41,6 +41,10 @@ Public Class SecureExit
             passwd = CType(regKey.GetValue("ExitWord"), String)
         Catch ex As Exception
             passwd = DEFAULT_EXIT_PASSWORD
+        Finally
+            If regKey IsNot Nothing Then
+                regKey.Close()
+            End If
         End Try
 
         ' Ignore Exit Password in Resgistry

@@ -449,6 +449,8 @@ Partial Public Class formMain
         Dim brInstrument As SolidBrush
         brInstrument = New SolidBrush(Color.Black)
         Dim sDispersionMode As String
+        Dim bColorsChanged As Boolean
+        Dim bMarkersOff As Boolean
 
 
         Try
@@ -461,9 +463,9 @@ Partial Public Class formMain
 
             ypad = 10
 
-            ' Every appearance change made to this graph control below is undone before the With
-            ' block ends, because the same control is still on screen. Keep each save, change and
-            ' restore in matching pairs.
+            ' Every appearance change made to this graph control below is undone in Finally,
+            ' because the same control is still on screen. Keep each save, change and restore in
+            ' matching pairs.
             With ODADisp.ActiveGraph.MyUIGraph().AxCWGraph1
                 '----------------------------------------------------------------------------
                 'Keep some information about the graph before we print
@@ -486,6 +488,7 @@ Partial Public Class formMain
                 '----------------------------------------------------------------------------
                 'Turn off the markers
                 '----------------------------------------------------------------------------
+                bMarkersOff = True
                 ODADisp.ActiveGraph.Trace(0).MarkerMode = ODATrace.eMarkerMode.Off
                 ODADisp.ActiveGraph.Trace(1).MarkerMode = ODATrace.eMarkerMode.Off
                 ODADisp.ActiveGraph.UpdateMarkers(True)
@@ -494,6 +497,7 @@ Partial Public Class formMain
                 'If this is a color printer, then set the lines to the print colors,
                 'otherwise keep the trace colors.
                 '----------------------------------------------------------------------------
+                bColorsChanged = True
                 If Not Me.PrintAllDocuments.PrinterSettings.SupportsColor() Then
                     'Line color of traces
                     linecolor = .Plots.Item(4).LineColor
@@ -535,18 +539,6 @@ Partial Public Class formMain
                 e.Graphics.DrawString(ODADisp.ActiveGraph.Trace(0).Label, printFontSmall, brlegend4, marginLeft + plotHeight * 0.05, marginTop)
                 e.Graphics.DrawString(ODADisp.ActiveGraph.Trace(1).Label, printFontSmall, brlegend8, marginLeft + plotHeight * 0.85, marginTop)
 
-                '----------------------------------------------------------------------------
-                'Replace colors to screen display colors
-                '----------------------------------------------------------------------------
-                .Axes.Item(1).Labels.Color = tickx
-                .Axes.Item(2).Labels.Color = ticky
-                .Axes.Item(3).Labels.Color = tickz
-                .PlotAreaColor = plotareacolor
-                .GraphFrameColor = Bordercolor
-                If Not Me.PrintAllDocuments.PrinterSettings.SupportsColor() Then
-                    .Plots.Item(4).LineColor = linecolor
-                    .Plots.Item(8).LineColor = linecolor2
-                End If
             End With
 
             '. show readable frequency/wavelength text beneath each of the scales
@@ -581,24 +573,56 @@ Partial Public Class formMain
 
             results = Nothing
 
-            '----------------------------------------------------------------------------
-            'Place the markers back in the graph
-            '----------------------------------------------------------------------------
-            ODADisp.ActiveGraph.Trace(0).MarkerMode = markerMode
-            ODADisp.ActiveGraph.Trace(1).MarkerMode = markerMode2
-            If ODADisp.ActiveGraph.Trace(0).MarkerMode = ODATrace.eMarkerMode.DefaultMarkers Then
-                ODADisp.ActiveGraph.Trace(0).Marker1X = Marker1X
-                ODADisp.ActiveGraph.Trace(0).Marker2X = Marker2X
-            End If
-            If ODADisp.ActiveGraph.Trace(1).MarkerMode = ODATrace.eMarkerMode.DefaultMarkers Then
-                ODADisp.ActiveGraph.Trace(1).Marker1X = Marker1Y
-                ODADisp.ActiveGraph.Trace(1).Marker2X = Marker2Y
-            End If
-            ODADisp.ActiveGraph.UpdateMarkers(False)
         Catch ex As Exception
             ' Cancelling stops the print job so that a partial page is not sent.
             e.Cancel = True
             InstServer.LogStatus("Print Error: " & ex.Message, EventLogEntryType.Warning)
+        Finally
+            ' The graph is still on screen, so its colours and markers are put back even when the
+            ' page failed.
+            Try
+                If bColorsChanged Then
+                    With ODADisp.ActiveGraph.MyUIGraph().AxCWGraph1
+                        '----------------------------------------------------------------------------
+                        'Replace colors to screen display colors
+                        '----------------------------------------------------------------------------
+                        .Axes.Item(1).Labels.Color = tickx
+                        .Axes.Item(2).Labels.Color = ticky
+                        .Axes.Item(3).Labels.Color = tickz
+                        .PlotAreaColor = plotareacolor
+                        .GraphFrameColor = Bordercolor
+                        If Not Me.PrintAllDocuments.PrinterSettings.SupportsColor() Then
+                            .Plots.Item(4).LineColor = linecolor
+                            .Plots.Item(8).LineColor = linecolor2
+                        End If
+                    End With
+                End If
+                If bMarkersOff Then
+                    '----------------------------------------------------------------------------
+                    'Place the markers back in the graph
+                    '----------------------------------------------------------------------------
+                    ODADisp.ActiveGraph.Trace(0).MarkerMode = markerMode
+                    ODADisp.ActiveGraph.Trace(1).MarkerMode = markerMode2
+                    If ODADisp.ActiveGraph.Trace(0).MarkerMode = ODATrace.eMarkerMode.DefaultMarkers Then
+                        ODADisp.ActiveGraph.Trace(0).Marker1X = Marker1X
+                        ODADisp.ActiveGraph.Trace(0).Marker2X = Marker2X
+                    End If
+                    If ODADisp.ActiveGraph.Trace(1).MarkerMode = ODATrace.eMarkerMode.DefaultMarkers Then
+                        ODADisp.ActiveGraph.Trace(1).Marker1X = Marker1Y
+                        ODADisp.ActiveGraph.Trace(1).Marker2X = Marker2Y
+                    End If
+                    ODADisp.ActiveGraph.UpdateMarkers(False)
+                End If
+            Catch ex As Exception
+                e.Cancel = True
+                InstServer.LogStatus("Print Error: " & ex.Message, EventLogEntryType.Warning)
+            End Try
+            printFont.Dispose()
+            printFontSubHead.Dispose()
+            printFontSmall.Dispose()
+            brInstrument.Dispose()
+            If brlegend4 IsNot Nothing Then brlegend4.Dispose()
+            If brlegend8 IsNot Nothing Then brlegend8.Dispose()
         End Try
 
     End Sub

@@ -108,6 +108,8 @@ Partial Public Class formMain
                     ' 75%, both on the row above the image.
                     e.Graphics.DrawString(ODADisp.Graph(iGraph).Trace(0).Label, fontTraceName, brtraceAcolor, dblLeft1 + imageWidth * 0.05, dblTop1)
                     e.Graphics.DrawString(ODADisp.Graph(iGraph).Trace(1).Label, fontTraceName, brTraceBcolor, dblLeft1 + imageWidth * 0.75, dblTop1)
+                    brtraceAcolor.Dispose()
+                    brTraceBcolor.Dispose()
 
                     .Axes(1).Labels.Color = iXAxisLabelColor
                     .Axes(2).Labels.Color = iYAxisLabelColor
@@ -162,6 +164,10 @@ Partial Public Class formMain
                 End Select
                 e.Graphics.DrawString("Dispersion Mode:  " & strDispersionMode, font2, blackBrush, e.MarginBounds.Left + imageWidth, iDetailsStartY + 20)
             End With
+            font1.Dispose()
+            font2.Dispose()
+            fontTraceName.Dispose()
+            blackBrush.Dispose()
 
         Catch ex As Exception
             ' Any error cancels the whole print job and is logged as a warning.
@@ -284,6 +290,7 @@ Partial Public Class formMain
             Else
                 Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
             End If
+            subKey.Close()
 
 
             ShowSplashScreen(True)
@@ -352,7 +359,7 @@ Partial Public Class formMain
 
         ' While a full local panel is open, a close request only dismisses that panel and the
         ' application keeps running.
-        If UIManager.GetPanelType(UIManager.CurrentPanel) = DisplayUI.eGUIState.Local_FullPanel Then
+        If Not bNoExitPrompt AndAlso UIManager.GetPanelType(UIManager.CurrentPanel) = DisplayUI.eGUIState.Local_FullPanel Then
             e.Cancel = True
             UIManager.FrontPanelEndTabSpaceMode()
             UIManager.CurrentPanel = DisplayUI.PanelName.noPanel
@@ -372,6 +379,7 @@ Partial Public Class formMain
             UIManager.FrontPanelBeginTabSpaceMode()
             Dim dlgExitOptions As New SecureExit
             response = dlgExitOptions.ShowDialog(Me)
+            dlgExitOptions.Dispose()
             UIManager.FrontPanelEndTabSpaceMode()
         End If
 
@@ -761,6 +769,7 @@ Partial Public Class formMain
             frmHelpAbout.ShowDialog()
         Finally
             UIManager.FrontPanelEndTabSpaceMode()
+            frmHelpAbout.Dispose()
         End Try
     End Sub
 #End Region

@@ -61,7 +61,7 @@ Partial Public Class formMain
                 ' over 25000 m gives 0.5 / sqrt(25) = 0.1 ps/sqrt(km). Zero DGD with zero length
                 ' gives 0/0 = NaN, and a negative length gives NaN from Sqrt; both show N/A.
                 value = UIManager.MeanDGD1 / Math.Sqrt(UIManager.DeviceLengthForCalculations(ODACommon.eODAPort.port1) / 1000.0)
-                If (value = 0) Or Double.IsNaN(value) Then
+                If (value = 0) Or Double.IsNaN(value) Or Double.IsInfinity(value) Then
                     lblInfoArea.Text = "PMD-1: N/A"
                 Else
                     lblInfoArea.Text = "PMD-1: " & value.ToString("#0.0000") & " ps/sqrt(km)"
@@ -69,7 +69,7 @@ Partial Public Class formMain
 
             Case 6 'PMD Port 2
                 value = UIManager.MeanDGD2 / Math.Sqrt(UIManager.DeviceLengthForCalculations(ODACommon.eODAPort.port2) / 1000.0)
-                If (value = 0) Or Double.IsNaN(value) Then
+                If (value = 0) Or Double.IsNaN(value) Or Double.IsInfinity(value) Then
                     lblInfoArea.Text = "PMD-2: N/A"
                 Else
                     lblInfoArea.Text = "PMD-2: " & value.ToString("#0.0000") & " ps/sqrt(km)"
@@ -401,7 +401,7 @@ Partial Public Class formMain
         'Allow these controls to be enabled
         UcStatusRow1.Enabled = True
         ToolBar1.Enabled = True
-        tbtnStop.Enabled = True
+        tbtnStop.Enabled = AllowAbort
         tbtnStart.Enabled = False
         tbtnStop.ImageIndex = 14
         tbtnStart.ImageIndex = 13

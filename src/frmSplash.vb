@@ -27,28 +27,36 @@ Public Class frmSplash
 
     Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
         Dim buffer As Integer = 10
+        Dim versionFont As New Font(System.Drawing.FontFamily.GenericSansSerif, 10)
+        Dim statusFont As New Font(System.Drawing.FontFamily.GenericSansSerif, 13)
+        Dim whiteBrush As New SolidBrush(System.Drawing.Color.White)
+        Dim blackPen As New Pen(System.Drawing.Color.Black)
 
         Dim rs As SizeF = e.Graphics.MeasureString("Version: " & m_Version, _
-                                            New Font(System.Drawing.FontFamily.GenericSansSerif, 10))
+                                            versionFont)
 
         e.Graphics.DrawString("Version: " & m_Version, _
-                        New Font(System.Drawing.FontFamily.GenericSansSerif, 10), _
-                        New SolidBrush(System.Drawing.Color.White), _
+                        versionFont, _
+                        whiteBrush, _
                         CSng(buffer), _
                         CSng(buffer))
 
         Dim statusTextSize As SizeF = e.Graphics.MeasureString(m_StatusMessage, _
-                                                       New Font(System.Drawing.FontFamily.GenericSansSerif, 13))
+                                                       statusFont)
         e.Graphics.DrawString(m_StatusMessage, _
-                        New Font(System.Drawing.FontFamily.GenericSansSerif, 13), _
-                        New SolidBrush(System.Drawing.Color.White), _
+                        statusFont, _
+                        whiteBrush, _
                         20, _
                         450)
         ' The text is drawn at (20, 450), so the box starts 3 px above and left of it and is 6 px
         ' larger, leaving 3 px on every side. For text measuring 100 x 20 the box is at (17, 447),
         ' 106 x 26.
         Dim StatusStringRectangle As Rectangle = New Rectangle(17, 447, statusTextSize.ToSize.Width + 6, statusTextSize.ToSize.Height + 6)
-        e.Graphics.DrawRectangle(New Pen(System.Drawing.Color.Black), StatusStringRectangle)
+        e.Graphics.DrawRectangle(blackPen, StatusStringRectangle)
+        versionFont.Dispose()
+        statusFont.Dispose()
+        whiteBrush.Dispose()
+        blackPen.Dispose()
 
     End Sub
     Public Sub DisplayStatusMessage(ByVal TextMessage As String)

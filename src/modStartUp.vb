@@ -155,9 +155,11 @@ Friend Module modStartUp
             Console.WriteLine(ex.Message)
         Catch ex As ODAUI_Exception
             ' Number 66 is caught but only logged; every other ODAUI_Exception number is
-            ' swallowed here with no output.
+            ' shown in a message box.
             If ex.Number = 66 Then    ' Hack to get around the ThreadAbortExeption on UI for niCAN card
                 Console.WriteLine("Caught Thread Abort: " & ex.ToString)
+            Else
+                MsgBox("modStartup: Unhandled ODA Exception:" & ex.ToString)
             End If
         Catch ex As System.Threading.ThreadAbortException
             Console.WriteLine("Caught Thread Abort: " & ex.ToString)

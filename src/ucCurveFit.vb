@@ -197,6 +197,7 @@ Partial Public Class ucCurveFit
             cmbAlgorithm.SelectedItem = ODADisp.ActiveTrace.CurrentCurveFit
         End If
 
+        Dim savedMode As ODATrace.eTraceMode = ODADisp.ActiveTrace.TraceMode
         Select Case ODADisp.ActiveTrace.TraceMode
             Case ODATrace.eTraceMode.ActualCurveFit
                 chkEnabled.Checked = True
@@ -217,8 +218,12 @@ Partial Public Class ucCurveFit
         ' Setting Checked to its current value raises no CheckedChanged event, so this call
         ' applies the trace mode and control states explicitly. It also resets any TraceMode left
         ' by the chkOrigTrace handler during the Select above. Smooth and ActualSmooth leave
-        ' chkEnabled unchecked, so this call sets them to Actual.
+        ' chkEnabled unchecked, so the smoothing mode is restored after this call.
         UpdateChkEnabled()
+        If savedMode = ODATrace.eTraceMode.ActualSmooth OrElse savedMode = ODATrace.eTraceMode.Smooth Then
+            ODADisp.ActiveTrace.TraceMode = savedMode
+            ApplyAlgorithm()
+        End If
     End Sub
 
 

@@ -725,7 +725,7 @@ Public Class ucFileExport
 
 
         Catch ex As Exception
-
+            SendErrorToUI("Could not delete folder - " & ex.Message, EventLogEntryType.Warning, True)
         Finally
             UIManager.FrontPanelEndTabSpaceMode()
         End Try
@@ -886,6 +886,7 @@ Public Class ucFileExport
         Dim nf As New frmNewFolder
 
         nf.ShowDialog(Me.FindForm())
+        nf.Dispose()
 
     End Sub
 
@@ -936,6 +937,7 @@ Public Class ucFileExport
 
         Dim datalog As New frmDataLogging
         datalog.ShowDialog(Me.FindForm())
+        datalog.Dispose()
 
     End Sub
 

@@ -424,7 +424,7 @@ Public Class ucFileSave
             UIManager.FrontPanelBeginTabSpaceMode()
             response = MsgBox("Are you sure you want to delete this folder?" & vbCrLf & currentDirectory, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Delete Folder")
         Catch ex As Exception
-
+            SendErrorToUI("Could not delete folder - " & ex.Message, EventLogEntryType.Warning, True)
         Finally
             UIManager.FrontPanelEndTabSpaceMode()
         End Try
@@ -558,6 +558,7 @@ Public Class ucFileSave
 
         Dim f As New frmNewFolder
         f.ShowDialog(Me.FindForm)
+        f.Dispose()
 
     End Sub
 

@@ -63,6 +63,8 @@ Public Class ucHiLite
         g.DrawRectangle(Pen, R)
         Dim Br As New SolidBrush(m_BorderColor)
         g.FillRectangle(Br, R)
+        Br.Dispose()
+        Pen.Dispose()
     End Sub
 
     Private Sub ucHiLite_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

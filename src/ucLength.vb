@@ -77,7 +77,7 @@ Partial Public Class ucLength
             DefineNeighbors(chkAlwaysMeasureLength, btnBeginLength, btnClose, Nothing, Nothing)
 
             DefineNeighbors(btnClose, btnBeginLength, cmbLengthMode, btnDefaults, btnDefaults)
-            DefineNeighbors(btnDefaults, chkAlwaysMeasureLength, cmbLengthMode, btnClose, btnClose)
+            DefineNeighbors(btnDefaults, btnBeginLength, cmbLengthMode, btnClose, btnClose)
 
             Me.lblCalcNote.Visible = True
             Me.AxNumMeasured1.Visible = True
@@ -214,6 +214,7 @@ Partial Public Class ucLength
         End With
 
         SettingsLoad(False)
+        UpdateLengthDependencies()
     End Sub
 
     Private Sub SetNumericLimits()
@@ -268,6 +269,7 @@ Partial Public Class ucLength
         Catch ex As Exception
             Console.WriteLine(ex.Message)
             Console.WriteLine(ex.StackTrace)
+            SendErrorToUI("ucLength: " + ex.Message, EventLogEntryType.Error, True)
         End Try
     End Sub
 

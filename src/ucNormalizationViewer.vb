@@ -168,8 +168,12 @@ Public Class ucNormalizationViewer
         ' Tab-space mode is on only while the modal dialog is shown and is turned off as soon as
         ' it closes.
         modStartUp.UIManager.FrontPanelBeginTabSpaceMode()
-        f.ShowDialog(Me.FindForm)
-        modStartUp.UIManager.FrontPanelEndTabSpaceMode()
+        Try
+            f.ShowDialog(Me.FindForm)
+        Finally
+            modStartUp.UIManager.FrontPanelEndTabSpaceMode()
+            f.Dispose()
+        End Try
         ReloadData()
     End Sub
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
@@ -415,6 +419,7 @@ Public Class ucNormalizationViewer
         Try
             StartNorm()
         Catch ex As Exception
+            SendErrorToUI(ex.Message, EventLogEntryType.Error, True)
         End Try
     End Sub
 
@@ -507,43 +512,46 @@ Public Class ucNormalizationViewer
         ' The measurement's port mode is overwritten only for the conflict check and the trigger.
         ' It is put back from portSelection at the end of this method.
         Dim portSelection As ODACommon.ePortsEnabled = ms.PortMode
-        ' Indexes 0, 1 and 2 follow the item order in cmbPort: Port 1, Port 2, then all ports.
-        ' Reordering the items would change the mode that is used.
-        Select Case cmbPort.SelectedIndex
-            Case 0
-                ms.PortMode = ODACommon.ePortsEnabled.Port1
-            Case 1
-                ms.PortMode = ODACommon.ePortsEnabled.Port2
-            Case 2
-                ms.PortMode = ODACommon.ePortsEnabled.Both
-        End Select
+        Try
+            ' Indexes 0, 1 and 2 follow the item order in cmbPort: Port 1, Port 2, then all ports.
+            ' Reordering the items would change the mode that is used.
+            Select Case cmbPort.SelectedIndex
+                Case 0
+                    ms.PortMode = ODACommon.ePortsEnabled.Port1
+                Case 1
+                    ms.PortMode = ODACommon.ePortsEnabled.Port2
+                Case 2
+                    ms.PortMode = ODACommon.ePortsEnabled.Both
+            End Select
 
-        ' Whether a port already has a normalization is judged from the first point of its gain
-        ' data.
-        Dim hasPortOneNorm As Boolean = InstrumentServer.InstrumentServer.CheckValidFirstPoint(modStartUp.InstServer.NormState.NormalizationObj.Results.Port1.Gain.RawData)
-        Dim hasPortTwoNorm As Boolean = InstrumentServer.InstrumentServer.CheckValidFirstPoint(modStartUp.InstServer.NormState.NormalizationObj.Results.Port2.Gain.RawData)
+            ' Whether a port already has a normalization is judged from the first point of its gain
+            ' data.
+            Dim hasPortOneNorm As Boolean = InstrumentServer.InstrumentServer.CheckValidFirstPoint(modStartUp.InstServer.NormState.NormalizationObj.Results.Port1.Gain.RawData)
+            Dim hasPortTwoNorm As Boolean = InstrumentServer.InstrumentServer.CheckValidFirstPoint(modStartUp.InstServer.NormState.NormalizationObj.Results.Port2.Gain.RawData)
 
-        'Now if the settings are in conflict... then prompt the user to confirm a new norm.
-        Dim reason As String
-        ' On a conflict, Cancel returns without triggering. OK triggers the normalization, and the
-        ' existing data is cleared as the prompt states.
-        If modStartUp.InstServer.NormPortSettingsConflict(hasPortOneNorm, hasPortTwoNorm, ms.PortMode, reason) Then
-            modStartUp.UIManager.FrontPanelBeginTabSpaceMode()
-            Dim res As MsgBoxResult = MsgBox("Normalization settings conflict between ports. " & vbCrLf & vbCrLf & reason & _
-                vbCrLf & "Press OK to clear the existing normalization and proceed" & vbCrLf & "Press Cancel to preserve the existing normalization", MsgBoxStyle.OKCancel Or MsgBoxStyle.Question, "Proceed with Normalization?")
-            modStartUp.UIManager.FrontPanelEndTabSpaceMode()
+            'Now if the settings are in conflict... then prompt the user to confirm a new norm.
+            Dim reason As String
+            ' On a conflict, Cancel returns without triggering. OK triggers the normalization, and the
+            ' existing data is cleared as the prompt states.
+            If modStartUp.InstServer.NormPortSettingsConflict(hasPortOneNorm, hasPortTwoNorm, ms.PortMode, reason) Then
+                modStartUp.UIManager.FrontPanelBeginTabSpaceMode()
+                Dim res As MsgBoxResult = MsgBox("Normalization settings conflict between ports. " & vbCrLf & vbCrLf & reason & _
+                    vbCrLf & "Press OK to clear the existing normalization and proceed" & vbCrLf & "Press Cancel to preserve the existing normalization", MsgBoxStyle.OKCancel Or MsgBoxStyle.Question, "Proceed with Normalization?")
+                modStartUp.UIManager.FrontPanelEndTabSpaceMode()
 
-            If res = MsgBoxResult.OK Then
-                'If the user clicked OK then trigger
+                If res = MsgBoxResult.OK Then
+                    'If the user clicked OK then trigger
+                    modStartUp.InstServer.Trigger(ODACommon.enumAcquisitionMode.Normalization)
+                End If
+            Else
+                'No conflict so trigger 
                 modStartUp.InstServer.Trigger(ODACommon.enumAcquisitionMode.Normalization)
             End If
-        Else
-            'No conflict so trigger 
-            modStartUp.InstServer.Trigger(ODACommon.enumAcquisitionMode.Normalization)
-        End If
-        'switch back
-        ms.PortMode = portSelection
-        ms = Nothing
+        Finally
+            'switch back
+            ms.PortMode = portSelection
+            ms = Nothing
+        End Try
     End Sub
 
 

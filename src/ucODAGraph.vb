@@ -1055,6 +1055,11 @@ Public Class ucODAGraph
             GraphBackGround(3) = New Point(Me.Size.Width, 0)
             ' The outer border is drawn last so it sits on top of the fades and header fills.
             g.DrawPolygon(BorderPen, GraphBackGround)
+            BorderPen.Dispose()
+            BrushBackground.Dispose()
+            BrushBackgroundInActive.Dispose()
+            BrushTraceAColor.Dispose()
+            BrushTraceBColor.Dispose()
 
 
 
@@ -1291,6 +1296,10 @@ Public Class ucODAGraph
         BorderRect = New Rectangle( _
             Me.Size.Width - 10, 10, 10, Me.Size.Height - 20)
         g.FillRectangle(SideRightBrush, BorderRect)
+        SideTopBrush.Dispose()
+        SideBottomBrush.Dispose()
+        SideLeftBrush.Dispose()
+        SideRightBrush.Dispose()
 
     End Sub
 
@@ -1352,6 +1361,8 @@ Public Class ucODAGraph
 
             ' Use path gradient brush to fill ellipse.
             g.FillRectangle(pthGrBrush, BorderRect)
+            pthGrBrush.Dispose()
+            Path.Dispose()
         Next
 
     End Sub
@@ -1704,7 +1715,7 @@ Public Class ucODAGraph
                 PlotTrace(DestinationTrace, TraceType.Actual, TracePort.GD.RawData)
 
             Case eMeasurementType.None
-                Dim Temp(0) As Double
+                Dim Temp(1) As Double
 
                 PlotTrace(DestinationTrace, TraceType.Actual, Temp)
             Case eMeasurementType.PDL

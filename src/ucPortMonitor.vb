@@ -264,8 +264,8 @@ Partial Public Class ucPortMonitor
         ' Vary the min along with the max to prevent it
         ' from becoming greater than the max (causng a graph refresh)
         g.Axes(1).SetMinMax(g.Axes(1).Maximum - vNumPoints, g.Axes(1).Maximum)
-        ' The chart keeps at most MAX_POINTS points, whatever the span.
-        g.ChartLength = MAX_POINTS
+        ' The chart keeps a full span of points, and never fewer than MAX_POINTS.
+        g.ChartLength = Math.Max(MAX_POINTS, vNumPoints)
 
         g.ChartStyle = CType(0, CWUIControlsLib.CWChartStyles)
     End Sub

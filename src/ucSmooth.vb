@@ -136,6 +136,7 @@ Partial Public Class ucSmooth
         End Try
 
         'Set options based on trace mode for current trace
+        Dim PrevMode As ODATrace.eTraceMode = ODADisp.ActiveTrace.TraceMode
         Select Case ODADisp.ActiveTrace.TraceMode
             Case ODATrace.eTraceMode.ActualSmooth
                 chkEnabled.Checked = True
@@ -155,8 +156,13 @@ Partial Public Class ucSmooth
         End Select
 
         ' Runs even when no Checked value changed, so TraceMode and navigation always follow the
-        ' boxes. With smoothing unchecked this sets TraceMode to Actual.
+        ' boxes. With smoothing unchecked this sets TraceMode to Actual, and a curve-fit mode the
+        ' trace had is put back afterwards.
         UpdateChkEnabled() 'puts enable and disable values in control navigator
+        If PrevMode = ODATrace.eTraceMode.ActualCurveFit OrElse PrevMode = ODATrace.eTraceMode.CurveFit Then
+            ODADisp.ActiveTrace.TraceMode = PrevMode
+            ODADisp.ActiveGraph.RefreshGraph(ODADisp.ActiveTrace.TraceLetter, True, False)
+        End If
 
 
     End Sub

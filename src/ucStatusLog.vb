@@ -123,6 +123,7 @@ Public Class ucStatusLog
             Next
 
         Catch ex As Exception
+            SendErrorToUI("Error Refreshing Status Log: " & ex.Message, EventLogEntryType.Error, True)
         End Try
 
     End Sub

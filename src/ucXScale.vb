@@ -91,8 +91,13 @@ Public Class ucXScale
             Dim newStart As Double = CDbl(newValue) - newSpan / 2
             Dim newStop As Double = CDbl(newValue) + newSpan / 2
 
-            AxNumStart.Value = newStart
-            axNumStop.Value = newStop
+            If newStop > axNumStop.Value Then
+                axNumStop.Value = newStop
+                AxNumStart.Value = newStart
+            Else
+                AxNumStart.Value = newStart
+                axNumStop.Value = newStop
+            End If
             axNumSpan.Value = newStop - newStart
             UpdateInstServerRange()
         Catch ex As Exception
@@ -136,9 +141,8 @@ Public Class ucXScale
     End Sub
     Private Sub axNumSpan_ValueChanging(ByVal sender As Object, ByVal e As AxCWUIControlsLib._DCWNumEditEvents_ValueChangingEvent) _
         Handles axNumSpan.ValueChanging
-        ' Only zero or negative spans are replaced. A positive span smaller than MIN_SPAN passes
-        ' unchanged.
-        If e.newValue <= 0 Then
+        ' Spans smaller than MIN_SPAN, zero and negative ones included, are replaced with MIN_SPAN.
+        If e.newValue < MIN_SPAN Then
             e.newValue = MIN_SPAN
         End If
     End Sub
@@ -276,9 +280,14 @@ Public Class ucXScale
             bCouplingInProgress = True
 
             ' ValueChanging clamps each assignment against the other field's current value, so
-            ' writing Stop before Start decides which clamp applies.
-            axNumStop.Value = ODADisp.ActiveGraph.XStop
-            AxNumStart.Value = ODADisp.ActiveGraph.XStart
+            ' the order of writing Stop and Start decides which clamp applies.
+            If ODADisp.ActiveGraph.XStart < AxNumStart.Value Then
+                AxNumStart.Value = ODADisp.ActiveGraph.XStart
+                axNumStop.Value = ODADisp.ActiveGraph.XStop
+            Else
+                axNumStop.Value = ODADisp.ActiveGraph.XStop
+                AxNumStart.Value = ODADisp.ActiveGraph.XStart
+            End If
             If ODADisp.AxisSnapHorizontal = ODADisplay.eSnapMode.NoSnap Then
                 chkSnap.Checked = False
             Else

@@ -137,6 +137,7 @@ Public Class ucYScale
     Private Sub AxNumUnitsPerDiv_ValueChanged(ByVal sender As Object, ByVal e As AxCWUIControlsLib._DCWNumEditEvents_ValueChangedEvent) Handles AxNumUnitsPerDiv.ValueChanged
         Dim eAxis As ODAGraph.eAxisType
         Try
+            If bSupressValueChangedEventHandlers Then Return
             Select Case ODADisp.ActiveTrace.TraceLetter
                 Case ODACommon.eTraceLetter.A : eAxis = ODAGraph.eAxisType.LeftYAxis
                 Case ODACommon.eTraceLetter.B : eAxis = ODAGraph.eAxisType.RightYAxis
@@ -235,8 +236,8 @@ Public Class ucYScale
 
     Public Sub FetchValuesFromODADisp()
         Try
-            ' The flag stops the reference level and position handlers from writing these values
-            ' straight back to the trace. The units/div handler does not check it.
+            ' The flag stops the reference level, units/div and position handlers from writing
+            ' these values straight back to the trace.
             bSupressValueChangedEventHandlers = True
             AxNumRefLevel.Value = ODADisp.ActiveTrace.ReferenceLevel
             AxNumUnitsPerDiv.Value = ODADisp.ActiveTrace.UnitsPerDivision

@@ -89,6 +89,10 @@ Public Class DisplayTests
                                     p.axNumSpan.Value = 10            ' resizes about the centre
                                     Assert.Equal(1545.0, ODADisp(0).XStart, 6)
                                     Assert.Equal(1555.0, GraphUI(0).GetAxisRange(ODAGraph.eAxisType.XAxis).MaxValue, 6)
+                                    p.axNumCenter.Value = 1570        ' further than the span
+                                    Assert.Equal(1565.0, ODADisp(0).XStart, 6)
+                                    Assert.Equal(10.0, CDbl(p.axNumSpan.Value), 6)
+                                    p.axNumCenter.Value = 1550
                                     p.btnSyncAll.PerformClick()
                                     For g As Integer = 0 To 3
                                         Assert.Equal(1545.0, ODADisp(g).XStart, 6)
@@ -382,8 +386,14 @@ Public Class DisplayTests
                                     p.chkOrigTrace.Checked = False
                                     p.chkEnabled.Checked = False
                                     Assert.False(g.AxCWGraph1.Plots.Item(5).Visible)
+                                    p.chkEnabled.Checked = True
                                 End Sub)
+            ' Looking at the curve fit panel keeps the smoothing.
+            Open(0, KeyCodes.FPKEY.DISP_CURVEFIT)
+            Assert.Equal(ODATrace.eTraceMode.ActualSmooth, ODADisp(0)(0).TraceMode)
         Finally
+            Open(0, KeyCodes.FPKEY.DISP_SMOOTH)
+            ProgramFixture.OnUI(Sub() p.chkEnabled.Checked = False)
             ClosePanel()
         End Try
     End Sub
@@ -412,9 +422,13 @@ Public Class DisplayTests
                                     Assert.Equal(0.0, r0, 6)
                                     Assert.Equal(0.0, r1 / y.Length, 6)
                                     Assert.True(GraphUI(0).AxCWGraph1.Plots.Item(5).Visible)
-                                    p.chkEnabled.Checked = False
-                                    Assert.Equal(ODATrace.eTraceMode.Actual, ODADisp(0)(0).TraceMode)
                                 End Sub)
+            ' Looking at the smooth panel keeps the fit.
+            Open(0, KeyCodes.FPKEY.DISP_SMOOTH)
+            Assert.Equal(ODATrace.eTraceMode.ActualCurveFit, ODADisp(0)(0).TraceMode)
+            Open(0, KeyCodes.FPKEY.DISP_CURVEFIT)
+            ProgramFixture.OnUI(Sub() p.chkEnabled.Checked = False)
+            Assert.Equal(ODATrace.eTraceMode.Actual, ODADisp(0)(0).TraceMode)
         Finally
             ClosePanel()
         End Try

@@ -182,6 +182,23 @@ Public Class FileTests
         Assert.Contains("Please wait. Exporting", File.ReadAllText(Path.Combine(m_Dir, "exp.log")))
     End Sub
 
+    ' An image exported over a larger file of that name leaves only the new image.
+    <Fact>
+    Public Sub ImageExportOverALargerFileLeavesOnlyTheNewImage()
+        Dim p As ucFileExport = MainForm.UcFileExport1
+        Dim f As String = Path.Combine(m_Dir, "over.jpg")
+        File.WriteAllBytes(f, New Byte(8000000) {})
+        OpenIn(KeyCodes.FPKEY.FILE_EXPORT, p.DirListBox1, p.FileListBox1)
+        ProgramFixture.OnUI(Sub()
+                                p.cmbFileType.SelectedIndex = 1
+                                p.txtFileName.Text = "over"
+                            End Sub)
+        RunAnswering(Sub() p.btnSave.PerformClick(), "Export", "Yes")
+        ProgramFixture.WaitFor(Function() ProgramFixture.OnUI(Function() Not MainForm.ImageTimer.Enabled), 10)
+        Dim bytes() As Byte = File.ReadAllBytes(f)
+        Assert.Equal(New Byte() {&HFF, &HD9}, bytes.Skip(bytes.Length - 2).ToArray())
+    End Sub
+
     ' Under Mono a hidden panel's access key (Smooth's &Enable) took Alt+E and ended the program.
     <Fact>
     Public Sub AltEOnExportPanelExports()

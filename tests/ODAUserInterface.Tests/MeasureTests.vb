@@ -276,6 +276,22 @@ Public Class MeasureTests
                                     End Sub)
                 Assert.Equal(expected, shown.ToArray())
                 Assert.InRange(mean1, 0.0001, 100)
+
+                ' A zero length gives no PMD coefficient.
+                ProgramFixture.OnUI(Sub()
+                                        Settings.Length.SpecifiedLengthPort1 = 0
+                                        Settings.Length.SpecifiedLengthPort2 = 0
+                                        Try
+                                            MainForm.cmbInfoArea.SelectedIndex = 5
+                                            Assert.Equal("PMD-1: N/A", MainForm.lblInfoArea.Text)
+                                            MainForm.cmbInfoArea.SelectedIndex = 6
+                                            Assert.Equal("PMD-2: N/A", MainForm.lblInfoArea.Text)
+                                        Finally
+                                            Settings.Length.SpecifiedLengthPort1 = len1
+                                            Settings.Length.SpecifiedLengthPort2 = len2
+                                            MainForm.cmbInfoArea.SelectedIndex = 0
+                                        End Try
+                                    End Sub)
             End Sub, eDispersionMode.SteppedPolarization)
     End Sub
 #End Region
@@ -396,6 +412,26 @@ Public Class MeasureTests
                 End Function
             Assert.Equal(nextOrder, walk(True))
             Assert.Equal(prevOrder, walk(False))
+        Finally
+            ProgramFixture.OnUI(Sub()
+                                    UIManager.ChangeSelectedTrace(oldTrace)
+                                    UIManager.ToggleLayout(eLayoutMode.Large)
+                                End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>Up and Down in the one-graph view have no other graph to go to: the trace stays.</summary>
+    <Fact>
+    Public Sub UpAndDownInSingleLayoutKeepTheSelectedTrace()
+        Dim oldTrace As Integer = ODADisp.CurrentTrace
+        Try
+            ProgramFixture.OnUI(Sub()
+                                    UIManager.ChangeSelectedTrace(5)
+                                    UIManager.ToggleLayout(eLayoutMode.Single)
+                                End Sub)
+            ProgramFixture.Press(KeyCodes.FPKEY.NAV_UP)
+            ProgramFixture.Press(KeyCodes.FPKEY.NAV_DOWN)
+            Assert.Equal(5, ODADisp.CurrentTrace)
         Finally
             ProgramFixture.OnUI(Sub()
                                     UIManager.ChangeSelectedTrace(oldTrace)

@@ -59,6 +59,9 @@ Public Class RemoteTests
             ' The program's paths are Windows paths (backslashes), mapped by MONO_IOMAP.
             Assert.True(rc.RequestSave(file.Replace("/"c, "\"c)))
             Assert.True(IO.File.Exists(file))
+            IO.File.Delete(file)
+            Assert.True(rc.RequestSave(file))           ' forward slashes
+            Assert.True(IO.File.Exists(file))
         Finally
             rc.RequestAnnounceRemote(False)
             ProgramFixture.WaitFor(Function() UIManager.GUIState <> DisplayUI.eGUIState.Remote, 10)

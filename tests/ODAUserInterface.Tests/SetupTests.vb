@@ -280,6 +280,24 @@ Public Class SetupTests
                             End Sub)
     End Sub
 
+    ' J6: the panel the Length key opens closes back to the view the key was pressed in.
+    <Fact>
+    Public Sub LengthKeyPanelClosesBackToTheViewItWasPressedIn()
+        ProgramFixture.Press(KeyCodes.FPKEY.DISP_X)
+        ProgramFixture.OnUI(Sub()
+                                UIManager.CurrentPanel = DisplayUI.PanelName.noPanel
+                                UIManager.ToggleLayout(eLayoutMode.Half)
+                            End Sub)
+        Try
+            ProgramFixture.Press(KeyCodes.FPKEY.ACTION_LENGTH)
+            ProgramFixture.WaitFor(Function() InstServer.EngineState = enumEngineState.Idle, 10)
+            ProgramFixture.OnUI(Sub() UIManager.CurrentPanel = DisplayUI.PanelName.noPanel)
+            Assert.Equal(eLayoutMode.Half, ODADisp.GraphLayout)
+        Finally
+            ProgramFixture.OnUI(Sub() UIManager.ToggleLayout(eLayoutMode.Large))
+        End Try
+    End Sub
+
     ' J7
     <Fact>
     Public Sub OptimizeModulatorBiasShowsTheNewVoltageInInfoArea()

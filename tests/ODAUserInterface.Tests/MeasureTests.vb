@@ -387,7 +387,7 @@ Public Class MeasureTests
         End Try
     End Sub
 
-    ''' <summary>Next and previous trace visit every visible trace once per cycle, in the documented orders.</summary>
+    ''' <summary>Next and previous trace visit every visible trace once per cycle, in the documented orders; Up and Down move between graphs.</summary>
     <Theory>
     <InlineData(eLayoutMode.Single, "0,1,0", "0,1,0")>
     <InlineData(eLayoutMode.Half, "0,1,2,3,0", "0,3,2,1,0")>
@@ -412,26 +412,11 @@ Public Class MeasureTests
                 End Function
             Assert.Equal(nextOrder, walk(True))
             Assert.Equal(prevOrder, walk(False))
-        Finally
-            ProgramFixture.OnUI(Sub()
-                                    UIManager.ChangeSelectedTrace(oldTrace)
-                                    UIManager.ToggleLayout(eLayoutMode.Large)
-                                End Sub)
-        End Try
-    End Sub
-
-    ''' <summary>Up and Down in the one-graph view have no other graph to go to: the trace stays.</summary>
-    <Fact>
-    Public Sub UpAndDownInSingleLayoutKeepTheSelectedTrace()
-        Dim oldTrace As Integer = ODADisp.CurrentTrace
-        Try
-            ProgramFixture.OnUI(Sub()
-                                    UIManager.ChangeSelectedTrace(5)
-                                    UIManager.ToggleLayout(eLayoutMode.Single)
-                                End Sub)
+            ' Up then Down comes back to the trace it left; the one-graph view has nowhere to go.
+            ProgramFixture.OnUI(Sub() UIManager.ChangeSelectedTrace(1))
             ProgramFixture.Press(KeyCodes.FPKEY.NAV_UP)
             ProgramFixture.Press(KeyCodes.FPKEY.NAV_DOWN)
-            Assert.Equal(5, ODADisp.CurrentTrace)
+            Assert.Equal(1, ODADisp.CurrentTrace)
         Finally
             ProgramFixture.OnUI(Sub()
                                     UIManager.ChangeSelectedTrace(oldTrace)

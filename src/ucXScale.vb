@@ -91,13 +91,7 @@ Public Class ucXScale
             Dim newStart As Double = CDbl(newValue) - newSpan / 2
             Dim newStop As Double = CDbl(newValue) + newSpan / 2
 
-            If newStop > axNumStop.Value Then
-                axNumStop.Value = newStop
-                AxNumStart.Value = newStart
-            Else
-                AxNumStart.Value = newStart
-                axNumStop.Value = newStop
-            End If
+            WriteStartStop(newStart, newStop)
             axNumSpan.Value = newStop - newStart
             UpdateInstServerRange()
         Catch ex As Exception
@@ -105,6 +99,19 @@ Public Class ucXScale
         Finally
             bCouplingInProgress = False
         End Try
+    End Sub
+    ''' <summary>
+    ''' ValueChanging clamps each field against the other's current value, so a range that moves
+    ''' down is written Start first and one that moves up Stop first.
+    ''' </summary>
+    Private Sub WriteStartStop(ByVal newStart As Double, ByVal newStop As Double)
+        If newStart < AxNumStart.Value Then
+            AxNumStart.Value = newStart
+            axNumStop.Value = newStop
+        Else
+            axNumStop.Value = newStop
+            AxNumStart.Value = newStart
+        End If
     End Sub
     Private Sub CouplingXSpan(ByVal newValue As Double)
         Try
@@ -279,15 +286,7 @@ Public Class ucXScale
             ' and writes the range back to the graph.
             bCouplingInProgress = True
 
-            ' ValueChanging clamps each assignment against the other field's current value, so
-            ' the order of writing Stop and Start decides which clamp applies.
-            If ODADisp.ActiveGraph.XStart < AxNumStart.Value Then
-                AxNumStart.Value = ODADisp.ActiveGraph.XStart
-                axNumStop.Value = ODADisp.ActiveGraph.XStop
-            Else
-                axNumStop.Value = ODADisp.ActiveGraph.XStop
-                AxNumStart.Value = ODADisp.ActiveGraph.XStart
-            End If
+            WriteStartStop(ODADisp.ActiveGraph.XStart, ODADisp.ActiveGraph.XStop)
             If ODADisp.AxisSnapHorizontal = ODADisplay.eSnapMode.NoSnap Then
                 chkSnap.Checked = False
             Else
